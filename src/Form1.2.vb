@@ -40,7 +40,7 @@ Partial Public Class Form1
                 Cursor = Cursors.WaitCursor
 
                 Dim ThumbFile As String
-                Dim PngPath As String = TempFolder + "\"
+                Dim PngPath As String = TempFolder + Path.DirectorySeparatorChar
                 Dim Start_Time As String = "-ss 00:01:00.000"
                 Dim Duration As String = "-t 1 -f mjpeg"
                 Dim Size As String = "-vf " & Quote & "scale=-1:100" & Quote
@@ -512,7 +512,7 @@ Partial Public Class Form1
             Else
 
                 Image_IMG = ImageList1.Images(0)
-                Values = lines.Split(vbCrLf)
+                Values = lines.Split(vbLf)
 
                 Value_Format = "N/A"
                 Value_File_Size = "N/A"

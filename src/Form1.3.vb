@@ -244,11 +244,11 @@ Partial Public Class Form1
                 ' LANRELIA_002_clip.mp4 is tried next, and so on.
                 Dim o_no = 1
                 Dim o_FileName = Path.GetFileNameWithoutExtension(InputFile)
-                OutputFile = OutputPath & "\" & "LANRELIA_" & o_no.ToString("000") & "_" & o_FileName & Extension
+                OutputFile = OutputPath & Path.DirectorySeparatorChar & "LANRELIA_" & o_no.ToString("000") & "_" & o_FileName & Extension
 
                 Do While File.Exists(OutputFile)
                     o_no += 1
-                    OutputFile = OutputPath & "\" & "LANRELIA_" & o_no.ToString("000") & "_" & o_FileName & Extension
+                    OutputFile = OutputPath & Path.DirectorySeparatorChar & "LANRELIA_" & o_no.ToString("000") & "_" & o_FileName & Extension
                 Loop
 
                 Dim myI_Name As String = Path.GetFileName(InputFile)
@@ -275,7 +275,7 @@ Partial Public Class Form1
                 Dim vResizeCoefficient As String = "2"
 
                 '動画のリサイズ・一時ファイル
-                Dim RsFile As String = OutputPath & "\" & "Magnification_Temp" & Extension
+                Dim RsFile As String = OutputPath & Path.DirectorySeparatorChar & "Magnification_Temp" & Extension
 
                 If File.Exists(RsFile) Then
                     File.Delete(RsFile)
@@ -283,9 +283,9 @@ Partial Public Class Form1
 
                 'Out_Resolution
                 If Not (Out_Resolution.IndexOf("(") = 0) Then
-                    Dim MKOut_Resolution As String() = Out_Resolution.Split("(", StringSplitOptions.None)
+                    Dim MKOut_Resolution As String() = Out_Resolution.Split({"("}, StringSplitOptions.None)
                     If Not (MKOut_Resolution(1).IndexOf("x") = 0) Then
-                        Dim Wh_Out As String() = MKOut_Resolution(1).Split("x", StringSplitOptions.None)
+                        Dim Wh_Out As String() = MKOut_Resolution(1).Split({"x"}, StringSplitOptions.None)
                         If (Double.TryParse(Wh_Out(0), VRs_H)) Then
                         End If
                     End If
@@ -508,11 +508,11 @@ Partial Public Class Form1
                     'Magnification_filter
                     InputFile = RsFile
                     o_no = 1
-                    OutputFile = OutputPath & "\" & "LANRELIA_" & Magnification_filter_name & "_" & o_no.ToString("000") & "_" & o_FileName & Extension
+                    OutputFile = OutputPath & Path.DirectorySeparatorChar & "LANRELIA_" & Magnification_filter_name & "_" & o_no.ToString("000") & "_" & o_FileName & Extension
 
                     Do While File.Exists(OutputFile)
                         o_no += 1
-                        OutputFile = OutputPath & "\" & "LANRELIA_" & Magnification_filter_name & "_" & o_no.ToString("000") & "_" & o_FileName & Extension
+                        OutputFile = OutputPath & Path.DirectorySeparatorChar & "LANRELIA_" & Magnification_filter_name & "_" & o_no.ToString("000") & "_" & o_FileName & Extension
                     Loop
 
                 Else

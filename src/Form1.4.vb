@@ -536,11 +536,11 @@ Partial Public Class Form1
 
                     '▼-----Outline/General-Video/Audio-----------(2023.03.16)-----▼------------------------------
 
-                    If IO.File.Exists(TempFolder & "\" & Path.GetFileNameWithoutExtension(RemoteSourceFile) & ".PNG") Then
+                    If IO.File.Exists(TempFolder & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(RemoteSourceFile) & ".PNG") Then
                         ' The thumbnail is looked up in TempFolder by base name only, so sources
                         ' that differ only in folder or extension share one PNG. When none exists,
                         ' ImageList1's first image is shown.
-                        PictureBox1.ImageLocation = TempFolder & "\" & Path.GetFileNameWithoutExtension(RemoteSourceFile) & ".PNG"
+                        PictureBox1.ImageLocation = TempFolder & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(RemoteSourceFile) & ".PNG"
                     Else
                         PictureBox1.Image = ImageList1.Images.Item(0)
                     End If
@@ -567,7 +567,7 @@ Partial Public Class Form1
                     Dim lines As String()
                     ' Each piece is trimmed before use, so a CR or LF left by the split never
                     ' reaches a key, a value or Outline_W.
-                    lines = output.Split(vbCrLf) '+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                    lines = output.Split(vbLf) '+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
 
                     Dim Outline_W As String = ""
 

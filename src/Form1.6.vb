@@ -708,7 +708,7 @@ Partial Public Class Form1
         Dim S_Values(Items_Count - 1) As String
 
         ' Combo is Object, so Items, FindStringExact and Selectedindex are resolved at run time.
-        For Each Val In Combo.Items
+        For Each Val As Object In Combo.Items
             S_a = Val
             ' Items carrying the original marker keep it through the sort. Items that do not parse
             ' as numbers are dropped from the list.

@@ -133,7 +133,7 @@ Partial Public Class Form1
         Try
             ' The path is relative to the current working directory, not to the executable's
             ' folder.
-            Dim Ini_file_path As String = Directory.GetCurrentDirectory & "\" & "Language\" & Language & ".ini"
+            Dim Ini_file_path As String = Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Language" & Path.DirectorySeparatorChar & Language & ".ini"
             If Not File.Exists(Ini_file_path) Then
                 MessageBox.Show("Language file not found" & vbCrLf & vbCrLf & "Please reinstall the program.", "Critical error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ' Application.Exit does not stop this method, so the Exit Sub is needed to skip

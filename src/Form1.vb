@@ -60,6 +60,21 @@ Partial Public Class Form1
     Dim Sauce_Audio_Bitrate As String
 
     ''' <summary>
+    ''' Original frame rate
+    ''' </summary>
+    Dim Sauce_Frame_rate As String
+
+    ''' <summary>
+    ''' Original display aspect ratio
+    ''' </summary>
+    Dim Sauce_Aspect_rate As String
+
+    ''' <summary>
+    ''' Original channels
+    ''' </summary>
+    Dim Sauce_Channel As String
+
+    ''' <summary>
     ''' Output video bit rate
     ''' </summary>
     Dim Out_Video_Bitrate As String
@@ -83,6 +98,11 @@ Partial Public Class Form1
     '''Output audio bit rate
     ''' </summary>
     Dim Out_Audio_Bitrate As String
+
+    ''' <summary>
+    ''' Output display aspect ratio
+    ''' </summary>
+    Dim Out_Aspect_rate As String
 
     ''' <summary>
     ''' Number of conversions
@@ -201,7 +221,7 @@ Partial Public Class Form1
             Output_settings_change()
 
             '解像度
-            Dim pct() As String = ComboBox6.Text.Split("(", System.StringSplitOptions.None)
+            Dim pct() As String = ComboBox6.Text.Split({"("}, System.StringSplitOptions.None)
             ' Expects exactly one "(", as in "HD (1280x720)", which gives width "1280" and height
             ' "720". Any other shape clears both values, and the group is then disabled below.
             If pct.Length = 2 Then
@@ -209,7 +229,7 @@ Partial Public Class Form1
                 If pct(1).IndexOf("x"c) > -1 Then
                     Dim rw As String
                     Dim rh As String
-                    Dim prcResolution() As String = pct(1).Split("x", System.StringSplitOptions.None)
+                    Dim prcResolution() As String = pct(1).Split({"x"}, System.StringSplitOptions.None)
                     rw = prcResolution(0)
                     rh = prcResolution(1)
                     Resolution_W = rw
@@ -872,6 +892,11 @@ Partial Public Class Form1
 
         Reset()
 
+        ' A cancelled run leaves the loop while ffmpeg still runs, so it is ended here.
+        If BackgroundWorker_cancel = True AndAlso Not prcFFMPEG.HasExited Then
+            prcFFMPEG.Kill()
+            prcFFMPEG.WaitForExit()
+        End If
         prcFFMPEG.Close()
         ' Set before the cancel check, so it is True after every run.
         Output_settings_change_flg = True
@@ -954,6 +979,108 @@ Partial Public Class Form1
             Exit Sub
         End Try
 
+    End Sub
+
+    Private Sub Form1_Load(sender As Object, e As EventArgs)
+        Language_Set("English")
+        Directory.CreateDirectory(Application_Data_Path)
+        Output_settings_copy_num = -1
+        psiProcInfo = New ProcessStartInfo()
+        prcFFMPEG = New Process()
+        Control_switch4()
+    End Sub
+
+    ''' <summary>
+    ''' Add videos
+    ''' </summary>
+    Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs)
+        If OpenFileDialog1.ShowDialog(Me) = DialogResult.OK Then Add_videos(OpenFileDialog1.FileNames)
+    End Sub
+
+    Private Sub Add_videos(File_Paths() As String)
+        InpErr = 0
+        For Each File_Path As String In File_Paths
+            Set_MediaFile(File_Path)
+        Next
+        ' The thumbnail worker ends by selecting the first row and enabling the controls.
+        If DataGridView1.Rows.Count > 0 Then BackgroundWorker2.RunWorkerAsync()
+    End Sub
+
+    Private Sub DataGridView1_CellClick(sender As Object, e As DataGridViewCellEventArgs)
+        V_File_Info()
+    End Sub
+
+    ''' <summary>
+    ''' Convert
+    ''' </summary>
+    Private Sub ToolStripButton5_Click(sender As Object, e As EventArgs)
+        FolderBrowserDialog1.SelectedPath = OutputPath
+        If FolderBrowserDialog1.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+        OutputPath = FolderBrowserDialog1.SelectedPath
+        Convert_start()
+    End Sub
+
+    Private Sub Convert_start()
+        Conversion_Count = 0
+        Conversion_Complete = 0
+        Conversion_Failed = 0
+        BackgroundWorker_cancel = False
+        Conversion_start_time = Now
+        Output_settings_change_flg = False
+        Control_switch2()
+        PreventSleep()
+        BackgroundWorker1.RunWorkerAsync()
+    End Sub
+
+    ''' <summary>
+    ''' Cancel
+    ''' </summary>
+    Private Sub ToolStripButton6_Click(sender As Object, e As EventArgs)
+        BackgroundWorker1.CancelAsync()
+    End Sub
+
+    ''' <summary>
+    ''' Copy the output settings of the first selected row
+    ''' </summary>
+    Private Sub ToolStripButton9_Click(sender As Object, e As EventArgs)
+        If DataGridView1.SelectedRows.Count = 0 Then Exit Sub
+        Output_settings_copy_num = DataGridView1.SelectedRows(0).Index
+        Control_switch1()
+    End Sub
+
+    ''' <summary>
+    ''' Paste the copied output settings into every selected row
+    ''' </summary>
+    Private Sub ToolStripButton10_Click(sender As Object, e As EventArgs)
+        For Each Row As DataGridViewRow In DataGridView1.SelectedRows
+            For c As Integer = 4 To 6
+                Row.Cells(c).Value = DataGridView1.Rows(Output_settings_copy_num).Cells(c).Value
+            Next
+        Next
+    End Sub
+
+    Private Sub ComboBox3_TextChanged(sender As Object, e As EventArgs)
+        If Not (ComboBox3.Text = "") Then
+            Output_settings_change()
+        End If
+    End Sub
+
+    Private Sub ComboBox4_TextChanged(sender As Object, e As EventArgs)
+        If Not (ComboBox4.Text = "") Then
+            Output_settings_change()
+        End If
+    End Sub
+
+    Private Sub ComboBox5_TextChanged(sender As Object, e As EventArgs)
+        If Not (ComboBox5.Text = "") Then
+            Output_settings_change()
+        End If
+    End Sub
+
+    Private Sub ComboBox13_TextChanged(sender As Object, e As EventArgs)
+        If Not (ComboBox13.Text = "") Then
+            Output_settings_change()
+        End If
     End Sub
 
 End Class
