@@ -289,7 +289,6 @@ Partial Class Form1
         Me.ComboBox4.Name = "ComboBox4"
         Me.ComboBox4.Location = New Point(130, 10)
         Me.ComboBox4.Width = 300
-        Me.ComboBox4.DropDownStyle = ComboBoxStyle.DropDownList
         Me.ComboBox4.Items.AddRange(New Object() {"AV1 (AOMedia Video 1)", "Scorenson Spark", "H.264 (MPEG-4 AVC)", "H.265 (MPEG-H HEVC)", "H.266 VVC (Versatile Video Coding)", "Xvid", "Divx", "MPEG-1", "MPEG-2", "MPEG-4", "WMV", "VP8", "VP9", "Theora", "FFV1"})
         Me.ComboBox4.SelectedIndex = 2
         Me.Label2.Name = "Label2"
@@ -297,7 +296,6 @@ Partial Class Form1
         Me.ComboBox8.Name = "ComboBox8"
         Me.ComboBox8.Location = New Point(130, 42)
         Me.ComboBox8.Width = 200
-        Me.ComboBox8.DropDownStyle = ComboBoxStyle.DropDownList
         Me.ComboBox8.Items.AddRange(New Object() {"libaom-av1", "libsvtav1", "flv", "libx264", "libx265", "libvvenc", "libxvid", "mpeg4", "mpeg1video", "mpeg2video", "wmv2", "libvpx", "libvpx-vp9", "libtheora", "ffv1", "copy"})
         Me.ComboBox8.SelectedIndex = 3
         Me.Label3.Name = "Label3"
@@ -419,7 +417,6 @@ Partial Class Form1
         Me.ComboBox5.Name = "ComboBox5"
         Me.ComboBox5.Location = New Point(130, 10)
         Me.ComboBox5.Width = 300
-        Me.ComboBox5.DropDownStyle = ComboBoxStyle.DropDownList
         Me.ComboBox5.DrawMode = DrawMode.OwnerDrawFixed
         Me.ComboBox5.Items.AddRange(New Object() {"AAC (Advanced Audio Coding)", "MP3 (MPEG-1 Audio Layer III)", "Opus", "Vorbis", "FLAC", "AC-3", "PCM"})
         For Each Audio_Codec_Name As String In Me.ComboBox5.Items
@@ -431,7 +428,6 @@ Partial Class Form1
         Me.ComboBox9.Name = "ComboBox9"
         Me.ComboBox9.Location = New Point(130, 42)
         Me.ComboBox9.Width = 200
-        Me.ComboBox9.DropDownStyle = ComboBoxStyle.DropDownList
         Me.ComboBox9.Items.AddRange(New Object() {"aac", "libmp3lame", "libopus", "libvorbis", "flac", "ac3", "pcm_s16le", "copy"})
         Me.ComboBox9.SelectedIndex = 0
         Me.Label11.Name = "Label11"
