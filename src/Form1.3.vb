@@ -155,36 +155,45 @@ Partial Public Class Form1
         End If
         Dim Row As DataGridViewRow
 
-        ' This lets the status bar, grid and text box be set below from a thread other than
-        ' the one that created them, without the cross-thread check throwing.
+        ' This lets the controls be read below from a thread other than the one that created
+        ' them, without the cross-thread check throwing. What changes them runs through Invoke on
+        ' their own thread: under Mono, drawing from two threads at once corrupts memory.
         Control.CheckForIllegalCrossThreadCalls = False
         For Each Row In DataGridView1.Rows
 
+            Invoke(New MethodInvoker(Sub()
             Row.Selected = True
             DataGridView1.FirstDisplayedScrollingRowIndex = Row.Index
+            End Sub))
 
             InputFile = Row.Cells(7).Value
 
             ' Every row is counted, including missing files, so "3 / 10" counts rows visited.
             ' The same number is written as "No." in the log.
             Conversion_Count += 1
+            Invoke(New MethodInvoker(Sub()
             ToolStripStatusLabel1.Text = Msg60 & Conversion_Count.ToString & " / " & DataGridView1.Rows.Count.ToString
+            End Sub))
 
             If File.Exists(InputFile) = False Then
 
                 ' TextLength converts to Boolean as nonzero, so a blank separator line is
                 ' added only when the box already holds text.
+                Invoke(New MethodInvoker(Sub()
                 If RichTextBox1.TextLength Then
                     RichTextBox1.Text = RichTextBox1.Text & vbNewLine
                 End If
 
                 RichTextBox1.Text = RichTextBox1.Text & vbNewLine &
                     Msg12 & Msg62 & InputFile
+                End Sub))
             Else
+                Invoke(New MethodInvoker(Sub()
                 ToolStripStatusLabel2.Text = Msg30 & " [ " & Msg29 & InputFile & " ]"
+                End Sub))
 
                 'Video File Information
-                V_File_Info()
+                Invoke(New MethodInvoker(AddressOf V_File_Info))
 
                 Dim strinfo As String
                 Using pInfo As New Process()
@@ -350,7 +359,9 @@ Partial Public Class Form1
 
                     End If
 
+                    Invoke(New MethodInvoker(Sub()
                     ToolStripProgressBar1.ProgressBar.Style = ProgressBarStyle.Blocks
+                    End Sub))
 
                     ' The magnification pass carries only the filter and thread options.
                     ' Codec, size, rate and audio settings are applied in the second pass,
@@ -406,7 +417,9 @@ Partial Public Class Form1
                             Exit Sub
                         End If
 
+                        Invoke(New MethodInvoker(Sub()
                         Call Control_switch2()
+                        End Sub))
 
                         ' ReadLine treats a bare carriage return as a line end, so each
                         ' progress refresh that ffmpeg writes with CR is read as its own line.
@@ -420,11 +433,13 @@ Partial Public Class Form1
                             ' stops reading. The output size check below still decides the
                             ' logged result.
                             If 0 <= (strFFOUT.IndexOf("Invalid argument")) Then
+                                Invoke(New MethodInvoker(Sub()
                                 If RichTextBox1.TextLength Then
                                     RichTextBox1.Text = RichTextBox1.Text & vbNewLine
                                 End If
                                 RichTextBox1.Text = RichTextBox1.Text & vbNewLine & Msg13 &
                                     " [ " & InputFile & " ]" & Msg61
+                                End Sub))
                                 Exit Do
                             Else
                                 If strFFOUT.Contains("frame=") Then
@@ -440,6 +455,7 @@ Partial Public Class Form1
                         ' With FCount 0 the bar is not moved. The clamp keeps the value at or
                         ' below 100 when ffmpeg reports more frames than MediaInfo counted.
                         ' For example, 450 of 900 gives 50.
+                        Invoke(New MethodInvoker(Sub()
                         If Not FCount = 0 Then
                             If currentFrameInt > FCount Then
                                 currentFrameInt = FCount
@@ -481,12 +497,14 @@ Partial Public Class Form1
                                 Msg35 & elapsedTime & strFFOUT
                         End If
                         StatusStrip1.Refresh()
+                        End Sub))
 
                         'start timer
                         sw.Start()
 
                     Loop Until prcFFMPEG.HasExited And strFFOUT = Nothing Or strFFOUT = ""
 
+                    Invoke(New MethodInvoker(Sub()
                     ToolStripStatusLabel3.Text = Msg34
 
                     If ToolStripProgressBar1.ProgressBar.Style <> ProgressBarStyle.Blocks Then
@@ -496,6 +514,7 @@ Partial Public Class Form1
                     If ToolStripProgressBar1.Value <> ToolStripProgressBar1.Maximum Then
                         ToolStripProgressBar1.Value = ToolStripProgressBar1.Maximum
                     End If
+                    End Sub))
 
                     '経過時間の処理
                     sw.Stop()
@@ -521,7 +540,9 @@ Partial Public Class Form1
                 End If
 
                 'Run Conversion
+                Invoke(New MethodInvoker(Sub()
                 ToolStripProgressBar1.ProgressBar.Style = ProgressBarStyle.Blocks
+                End Sub))
 
                 ' Each slot from {3} to {15} holds a whole option or is empty. Extra spaces
                 ' between arguments do not matter. Frame_minterpolate and Letter_box reach
@@ -573,17 +594,21 @@ Partial Public Class Form1
                         Exit Sub
                     End If
 
+                    Invoke(New MethodInvoker(Sub()
                     Call Control_switch2()
+                    End Sub))
 
                     strFFOUT = ffReader.ReadLine()
 
                     If Not strFFOUT = Nothing And Not strFFOUT = "" Then
                         If 0 <= (strFFOUT.IndexOf("Invalid argument")) Then
+                            Invoke(New MethodInvoker(Sub()
                             If RichTextBox1.TextLength Then
                                 RichTextBox1.Text = RichTextBox1.Text & vbNewLine
                             End If
                             RichTextBox1.Text = RichTextBox1.Text & vbNewLine & Msg13 &
                                 " [ " & InputFile & " ]" & Msg61
+                            End Sub))
                             Exit Do
                         Else
                             If strFFOUT.Contains("frame=") Then
@@ -593,6 +618,7 @@ Partial Public Class Form1
                         End If
                     End If
 
+                    Invoke(New MethodInvoker(Sub()
                     If Not FCount = 0 Then
                         If currentFrameInt > FCount Then
                             currentFrameInt = FCount
@@ -628,12 +654,14 @@ Partial Public Class Form1
 
                     End If
                     StatusStrip1.Refresh()
+                    End Sub))
 
                     'start timer
                     sw.Start()
 
                 Loop Until prcFFMPEG.HasExited And strFFOUT = Nothing Or strFFOUT = ""
 
+                Invoke(New MethodInvoker(Sub()
                 ToolStripStatusLabel3.Text = Msg80
 
                 If ToolStripProgressBar1.ProgressBar.Style <> ProgressBarStyle.Blocks Then
@@ -643,6 +671,7 @@ Partial Public Class Form1
                 If ToolStripProgressBar1.Value <> ToolStripProgressBar1.Maximum Then
                     ToolStripProgressBar1.Value = ToolStripProgressBar1.Maximum
                 End If
+                End Sub))
 
                 '経過時間の処理
                 sw.Stop()

@@ -1,0 +1,135 @@
+Public Class ConvertTests
+
+    ''' <summary>
+    ''' Starts a run into Folder as the Convert command does once its folder is chosen, and waits
+    ''' until the run has ended and its summary was closed.
+    ''' </summary>
+    Private Shared Sub Convert(Form As Form1, Folder As String, Optional While_Running As Action = Nothing)
+        Dim Run_Done As Boolean = False
+        AddHandler Form.BackgroundWorker1.RunWorkerCompleted, Sub() Run_Done = True
+        Set_Field(Form, "OutputPath", Folder)
+        Using Closer As New Dialog_Closer()
+            Run(Form, "Convert_start")
+            If While_Running IsNot Nothing Then While_Running()
+            Pump_Until(Function() Run_Done)
+        End Using
+    End Sub
+
+    Private Shared Function Log_Records() As Integer
+        Dim Log As String = Application_Data_Path & ConversionLog
+        Return If(File.Exists(Log), File.ReadAllLines(Log).Count(Function(Line) Line.StartsWith("No.;")), 0)
+    End Function
+
+    <Fact>
+    Public Sub Converting_writes_one_file_and_one_log_record_per_video()
+        Using Form As Form1 = Start_Form()
+            Add_Videos(Form, Clip("clipA.mp4"), Clip("clipB.mp4", "640x360", 30, Channels:=2))
+            Dim Folder As String = Temp_Folder("out")
+            Convert(Form, Folder)
+
+            Assert.True(File.Exists(Path.Combine(Folder, "LANRELIA_001_clipA.mp4")))
+            Assert.True(File.Exists(Path.Combine(Folder, "LANRELIA_001_clipB.mp4")))
+            Assert.Equal(2, Field(Form, "Conversion_Count"))
+            Assert.Equal(2, Field(Form, "Conversion_Complete"))
+            Assert.Equal(0, Field(Form, "Conversion_Failed"))
+            Assert.Equal(2, Log_Records())
+            Assert.Contains("Conversion_results;Complete", File.ReadAllText(Application_Data_Path & ConversionLog))
+            Assert.True(Form.ToolStripButton5.Enabled)
+
+            ' A second run into the same folder takes the next free number.
+            Convert(Form, Folder)
+            Assert.True(File.Exists(Path.Combine(Folder, "LANRELIA_002_clipA.mp4")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_changed_setting_shapes_the_output()
+        Using Form As Form1 = Start_Form()
+            Add_Videos(Form, Clip("clipA.mp4"))
+            Click_Row(Form, 0)
+            Form.ComboBox6.SelectedItem = "VGA (640x480)"
+            Form.ComboBox12.SelectedItem = "22050"
+            Dim Folder As String = Temp_Folder("out")
+            Convert(Form, Folder)
+
+            Dim Output As String = Path.Combine(Folder, "LANRELIA_001_clipA.mp4")
+            Assert.Equal("640x480", Tool("mediainfo", "--Output=""Video;%Width%x%Height%"" """ & Output & """").Trim())
+            Assert.Equal("22050", Tool("mediainfo", "--Output=""Audio;%SamplingRate%"" """ & Output & """").Trim())
+            Assert.Contains("Sampling_rate;-ar 22050", File.ReadAllText(Application_Data_Path & ConversionLog))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_magnification_filter_runs_its_own_pass()
+        Using Form As Form1 = Start_Form()
+            Add_Videos(Form, Clip("clipA.mp4"))
+            Click_Row(Form, 0)
+            Form.ComboBox6.SelectedItem = "VGA (640x480)"
+            Form.RadioButton4.Checked = True
+            Dim Folder As String = Temp_Folder("out")
+            Convert(Form, Folder)
+
+            Dim Output As String = Path.Combine(Folder, "LANRELIA_xBR_001_clipA.mp4")
+            Assert.True(File.Exists(Output))
+            Assert.False(File.Exists(Path.Combine(Folder, "Magnification_Temp.mp4")))
+            Assert.Equal("640x480", Tool("mediainfo", "--Output=""Video;%Width%x%Height%"" """ & Output & """").Trim())
+            Assert.Contains("Magnification filter;xBR", File.ReadAllText(Application_Data_Path & ConversionLog))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_missing_input_is_counted_and_logged_and_the_run_goes_on()
+        Using Form As Form1 = Start_Form()
+            Dim Gone As String = Path.Combine(Temp_Folder("gone"), "gone.mp4")
+            File.Copy(Clip("clipA.mp4"), Gone)
+            Add_Videos(Form, Gone, Clip("clipB.mp4", "640x360", 30, Channels:=2))
+            File.Delete(Gone)
+            Dim Folder As String = Temp_Folder("out")
+            Convert(Form, Folder)
+
+            Assert.Equal(2, Field(Form, "Conversion_Count"))
+            Assert.Equal(1, Field(Form, "Conversion_Complete"))
+            Assert.Contains("File not found.File Name : " & Gone, Form.RichTextBox1.Text)
+            Assert.True(File.Exists(Path.Combine(Folder, "LANRELIA_001_clipB.mp4")))
+            Assert.Equal(1, Log_Records())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Cancelling_stops_the_run_and_its_ffmpeg()
+        Using Form As Form1 = Start_Form()
+            Add_Videos(Form, Clip("long.mp4", "640x360", 25, Seconds:=120), Clip("clipA.mp4"))
+            Dim Folder As String = Temp_Folder("out")
+            Dim Running_Before As Integer = Process.GetProcessesByName("ffmpeg").Length
+            Convert(Form, Folder, Sub()
+                                      Pump_Until(Function() Form.ToolStripStatusLabel2.Text.Contains(" / "))
+                                      Run(Form, "ToolStripButton6_Click", Form.ToolStripButton6, EventArgs.Empty)
+                                  End Sub)
+
+            Assert.True(Field(Form, "BackgroundWorker_cancel"))
+            Assert.Equal(1, Field(Form, "Conversion_Count"))
+            Assert.Equal(0, Log_Records())
+            Assert.Equal(Running_Before, Process.GetProcessesByName("ffmpeg").Length)
+            Assert.True(Form.ToolStripButton5.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub The_shut_down_countdown_runs_shutdown_when_it_ends()
+        Using Form As Form1 = Start_Form()
+            File.Delete("shutdown.log")
+            For Each Restart As Boolean In {False, True}
+                Form.RadioButton2.Checked = Restart
+                Using Countdown As New Form6()
+                    Countdown.Show(Form)
+                    For Second As Integer = 1 To 60
+                        Run(Countdown, "Timer1_Tick", Countdown, EventArgs.Empty)
+                    Next
+                End Using
+            Next
+            Pump_Until(Function() File.Exists("shutdown.log") AndAlso File.ReadAllLines("shutdown.log").Length = 2, 10)
+            Assert.Equal({"/s /t 0", "/r /t 0"}, File.ReadAllLines("shutdown.log"))
+        End Using
+    End Sub
+
+End Class
