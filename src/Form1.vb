@@ -1021,6 +1021,9 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Convert_start()
+        ' Convert_video selects each row in turn and reads the settings of the first selected one,
+        ' so the selection starts empty.
+        DataGridView1.ClearSelection()
         Conversion_Count = 0
         Conversion_Complete = 0
         Conversion_Failed = 0

@@ -43,18 +43,20 @@ Public Class ConvertTests
     End Sub
 
     <Fact>
-    Public Sub A_changed_setting_shapes_the_output()
+    Public Sub Each_video_is_converted_with_its_own_settings()
         Using Form As Form1 = Start_Form()
-            Add_Videos(Form, Clip("clipA.mp4"))
+            Add_Videos(Form, Clip("clipA.mp4"), Clip("clipB.mp4", "640x360", 30, Channels:=2))
             Click_Row(Form, 0)
             Form.ComboBox6.SelectedItem = "VGA (640x480)"
             Form.ComboBox12.SelectedItem = "22050"
+            Form.DataGridView1.SelectAll()
             Dim Folder As String = Temp_Folder("out")
             Convert(Form, Folder)
 
             Dim Output As String = Path.Combine(Folder, "LANRELIA_001_clipA.mp4")
             Assert.Equal("640x480", Tool("mediainfo", "--Output=""Video;%Width%x%Height%"" """ & Output & """").Trim())
             Assert.Equal("22050", Tool("mediainfo", "--Output=""Audio;%SamplingRate%"" """ & Output & """").Trim())
+            Assert.Equal("640x360", Tool("mediainfo", "--Output=""Video;%Width%x%Height%"" """ & Path.Combine(Folder, "LANRELIA_001_clipB.mp4") & """").Trim())
             Assert.Contains("Sampling_rate;-ar 22050", File.ReadAllText(Application_Data_Path & ConversionLog))
         End Using
     End Sub
