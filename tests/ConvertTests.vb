@@ -2,9 +2,9 @@ Public Class ConvertTests
 
     ''' <summary>
     ''' Starts a run into Folder as the Convert command does once its folder is chosen, and waits
-    ''' until the run has ended and its summary was closed.
+    ''' until the run has ended and its summary was closed. Returns the captions of the closed dialogs.
     ''' </summary>
-    Private Shared Sub Convert(Form As Form1, Folder As String, Optional While_Running As Action = Nothing)
+    Private Shared Function Convert(Form As Form1, Folder As String, Optional While_Running As Action = Nothing) As List(Of String)
         Dim Run_Done As Boolean = False
         AddHandler Form.BackgroundWorker1.RunWorkerCompleted, Sub() Run_Done = True
         Set_Field(Form, "OutputPath", Folder)
@@ -12,8 +12,9 @@ Public Class ConvertTests
             Run(Form, "Convert_start")
             If While_Running IsNot Nothing Then While_Running()
             Pump_Until(Function() Run_Done)
+            Return Closer.Closed
         End Using
-    End Sub
+    End Function
 
     Private Shared Function Log_Records() As Integer
         Dim Log As String = Application_Data_Path & ConversionLog
@@ -25,8 +26,7 @@ Public Class ConvertTests
         Using Form As Form1 = Start_Form()
             Add_Videos(Form, Clip("clipA.mp4"), Clip("clipB.mp4", "640x360", 30, Channels:=2))
             Dim Folder As String = Temp_Folder("out")
-            Convert(Form, Folder)
-
+            Assert.Equal({"Conversion complete"}, Convert(Form, Folder))
             Assert.True(File.Exists(Path.Combine(Folder, "LANRELIA_001_clipA.mp4")))
             Assert.True(File.Exists(Path.Combine(Folder, "LANRELIA_001_clipB.mp4")))
             Assert.Equal(2, Field(Form, "Conversion_Count"))
@@ -117,18 +117,15 @@ Public Class ConvertTests
     End Sub
 
     <Fact>
-    Public Sub The_shut_down_countdown_runs_shutdown_when_it_ends()
+    Public Sub When_done_the_countdown_runs_shutdown_or_restart()
         Using Form As Form1 = Start_Form()
             File.Delete("shutdown.log")
-            For Each Restart As Boolean In {False, True}
-                Form.RadioButton2.Checked = Restart
-                Using Countdown As New Form6()
-                    Countdown.Show(Form)
-                    For Second As Integer = 1 To 60
-                        Run(Countdown, "Timer1_Tick", Countdown, EventArgs.Empty)
-                    Next
-                End Using
-            Next
+            Add_Videos(Form, Clip("clipA.mp4"))
+            Form.CheckBox4.Checked = True
+            Convert(Form, Temp_Folder("out"))
+            Form.RadioButton2.Checked = True
+            Convert(Form, Temp_Folder("out"))
+
             Pump_Until(Function() File.Exists("shutdown.log") AndAlso File.ReadAllLines("shutdown.log").Length = 2, 10)
             Assert.Equal({"/s /t 0", "/r /t 0"}, File.ReadAllLines("shutdown.log"))
         End Using

@@ -92,7 +92,8 @@ Module Host
     End Function
 
     ''' <summary>
-    ''' Closes every dialog that opens over Form1 while it lives, as a user pressing OK would.
+    ''' Closes every dialog that opens over Form1 while it lives, as a user pressing OK would, and
+    ''' lets the minute of a shut-down countdown pass at once.
     ''' </summary>
     Public Class Dialog_Closer
         Implements IDisposable
@@ -105,7 +106,11 @@ Module Host
 
         Private Sub Tick_Timer_Tick(sender As Object, e As EventArgs) Handles Tick_Timer.Tick
             For Each Open As Form In Application.OpenForms.Cast(Of Form).ToList()
-                If Not TypeOf Open Is Form1 AndAlso Not TypeOf Open Is Form6 Then
+                If TypeOf Open Is Form6 Then
+                    While Open.Visible
+                        Run(Open, "Timer1_Tick", Open, EventArgs.Empty)
+                    End While
+                ElseIf Not TypeOf Open Is Form1 Then
                     Closed.Add(Open.Text)
                     Open.Close()
                 End If
