@@ -54,9 +54,9 @@ Public Class ConvertTests
             Convert(Form, Folder)
 
             Dim Output As String = Path.Combine(Folder, "LANRELIA_001_clipA.mp4")
-            Assert.Equal("640x480", Tool("mediainfo", "--Output=""Video;%Width%x%Height%"" """ & Output & """").Trim())
-            Assert.Equal("22050", Tool("mediainfo", "--Output=""Audio;%SamplingRate%"" """ & Output & """").Trim())
-            Assert.Equal("640x360", Tool("mediainfo", "--Output=""Video;%Width%x%Height%"" """ & Path.Combine(Folder, "LANRELIA_001_clipB.mp4") & """").Trim())
+            Assert.Equal("640x480", Media_Info(Output, "Video;%Width%x%Height%"))
+            Assert.Equal("22050", Media_Info(Output, "Audio;%SamplingRate%"))
+            Assert.Equal("640x360", Media_Info(Path.Combine(Folder, "LANRELIA_001_clipB.mp4"), "Video;%Width%x%Height%"))
             Assert.Contains("Sampling_rate;-ar 22050", File.ReadAllText(Application_Data_Path & ConversionLog))
         End Using
     End Sub
@@ -74,7 +74,7 @@ Public Class ConvertTests
             Dim Output As String = Path.Combine(Folder, "LANRELIA_xBR_001_clipA.mp4")
             Assert.True(File.Exists(Output))
             Assert.False(File.Exists(Path.Combine(Folder, "Magnification_Temp.mp4")))
-            Assert.Equal("640x480", Tool("mediainfo", "--Output=""Video;%Width%x%Height%"" """ & Output & """").Trim())
+            Assert.Equal("640x480", Media_Info(Output, "Video;%Width%x%Height%"))
             Assert.Contains("Magnification filter;xBR", File.ReadAllText(Application_Data_Path & ConversionLog))
         End Using
     End Sub

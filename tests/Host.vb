@@ -92,6 +92,13 @@ Module Host
     End Function
 
     ''' <summary>
+    ''' What mediainfo prints of a file through an --Output template such as "Video;%Width%".
+    ''' </summary>
+    Public Function Media_Info(File_Path As String, Template As String) As String
+        Return Tool("mediainfo", "--Output=""" & Template & """ """ & File_Path & """").Trim()
+    End Function
+
+    ''' <summary>
     ''' Closes every dialog that opens over Form1 while it lives, as a user pressing OK would, and
     ''' lets the minute of a shut-down countdown pass at once.
     ''' </summary>
