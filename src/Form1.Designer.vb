@@ -535,7 +535,7 @@ Partial Class Form1
         AddHandler Me.ToolStripButton10.Click, AddressOf ToolStripButton10_Click
         AddHandler Me.ToolStripMenuItem12.Click, AddressOf ToolStripButton10_Click
         AddHandler Me.ToolStripMenuItem14.Click, AddressOf ToolStripButton10_Click
-        AddHandler Me.DataGridView1.CellClick, AddressOf DataGridView1_CellClick
+        AddHandler Me.DataGridView1.CellMouseClick, AddressOf DataGridView1_CellMouseClick
         AddHandler Me.ComboBox3.TextChanged, AddressOf ComboBox3_TextChanged
         AddHandler Me.ComboBox4.TextChanged, AddressOf ComboBox4_TextChanged
         AddHandler Me.ComboBox5.TextChanged, AddressOf ComboBox5_TextChanged

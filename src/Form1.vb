@@ -1006,7 +1006,7 @@ Partial Public Class Form1
         If DataGridView1.Rows.Count > 0 Then BackgroundWorker2.RunWorkerAsync()
     End Sub
 
-    Private Sub DataGridView1_CellClick(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub DataGridView1_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs)
         V_File_Info()
     End Sub
 

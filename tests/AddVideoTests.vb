@@ -49,4 +49,22 @@ Public Class AddVideoTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub A_mouse_click_shows_the_clicked_row_not_the_one_selected_before()
+        Using Form As Form1 = Start_Form()
+            Add_Videos(Form, Clip("clipA.mp4"), Clip("clipB.mp4", "640x360", 30, Channels:=2))
+            ' The grid's own mouse handling, in the order a click under Mono calls it.
+            For Each Index As Integer In {0, 1}
+                Dim Cell As Drawing.Rectangle = Form.DataGridView1.GetCellDisplayRectangle(1, Index, False)
+                Dim Press As New MouseEventArgs(MouseButtons.Left, 1, Cell.X + 5, Cell.Y + 5, 0)
+                Run(Form.DataGridView1, "OnMouseDown", Press)
+                Run(Form.DataGridView1, "OnClick", Press)
+                Run(Form.DataGridView1, "OnMouseClick", Press)
+                Run(Form.DataGridView1, "OnMouseUp", Press)
+            Next
+            Assert.EndsWith(Clip("clipB.mp4"), Form.ToolStripStatusLabel2.Text)
+            Assert.Equal("nHD (640x360)  < Original >", Form.ComboBox6.Text)
+        End Using
+    End Sub
+
 End Class

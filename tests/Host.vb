@@ -57,7 +57,7 @@ Module Host
     Public Sub Click_Row(Form As Form1, Index As Integer)
         Form.DataGridView1.ClearSelection()
         Form.DataGridView1.Rows(Index).Selected = True
-        Run(Form, "DataGridView1_CellClick", Form.DataGridView1, New DataGridViewCellEventArgs(1, Index))
+        Run(Form, "DataGridView1_CellMouseClick", Form.DataGridView1, New DataGridViewCellMouseEventArgs(1, Index, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
     End Sub
 
     Public Function Temp_Folder(Name As String) As String
