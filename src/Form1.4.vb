@@ -37,6 +37,8 @@ Partial Public Class Form1
             Out_Sampling_rate = ""
             Out_Audio_Bitrate = ""
             Out_Aspect_rate = ""
+            Out_Quality = ""
+            Out_Channel = ""
 
             Dim Find_Index As Integer
 
@@ -517,6 +519,22 @@ Partial Public Class Form1
                 Magnification_Filter_STR = "Magnification Filter : "
             End If
 
+            Dim Quality_Level_STR As String
+            Find_Index = Array.IndexOf(Message, "Msg165")
+            If Find_Index <> (-1) Then
+                Quality_Level_STR = Msg_String(Find_Index)
+            Else
+                Quality_Level_STR = "Quality Level Adjustment : "
+            End If
+
+            Dim Channel2_STR As String
+            Find_Index = Array.IndexOf(Message, "Msg160")
+            If Find_Index <> (-1) Then
+                Channel2_STR = Msg_String(Find_Index)
+            Else
+                Channel2_STR = "Channel : "
+            End If
+
             Try
                 Dim RemoteSourceFile As String
                 ' Only the first selected row is read, even when several are selected.
@@ -774,7 +792,7 @@ Partial Public Class Form1
                     Dim lines2 As String()
 
                     ' Cells(4) holds the planned video settings as lines of label and value.
-                    ' Cells(5) holds letterbox and filter, Cells(6) the audio settings, and
+                    ' Cells(5) holds quality level, letterbox and filter, Cells(6) the audio settings, and
                     ' Cells(7) the source path.
                     lines2 = DataGridView1.SelectedRows(0).Cells(4).Value.Split(vbCrLf)
 
@@ -840,6 +858,11 @@ Partial Public Class Form1
                                 '[5]
                                 RadioButton7.Checked = True
                             End If
+                        ElseIf path_W.IndexOf(Quality_Level_STR) <> (-1) Then ' 品質レベル
+
+                            ' Kept as text: Output_settings sets CheckBox3 from it, after this
+                            ' loop and the audio one have read the row.
+                            Out_Quality = path_W.Replace(Quality_Level_STR, "")
                         End If
                     Next
 
@@ -854,6 +877,9 @@ Partial Public Class Form1
                         ElseIf path_W.IndexOf(Bit_rate2_STR) <> (-1) Then 'ビットレート
 
                             Out_Audio_Bitrate = path_W.Replace(Bit_rate2_STR, "")
+                        ElseIf path_W.IndexOf(Channel2_STR) <> (-1) Then 'チャンネル
+
+                            Out_Channel = path_W.Replace(Channel2_STR, "")
                         End If
                     Next
                     'ListView1/Tex-----------(2025.04.21)-----▲------------------------------

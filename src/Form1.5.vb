@@ -172,6 +172,21 @@ Partial Public Class Form1
         ' statement. An exception partway through leaves it False.
         Output_settings_change_flg = False
 
+        ' The row's quality level is restored first. A level that is a number checks CheckBox3,
+        ' whose handler sets the codec's default level, so the stored one is set after it.
+        ' Unchecking returns NumericUpDown3 to the source bit rate, so the row's own bit rate is
+        ' put back after it.
+        Dim Out_Quality_Level As Integer
+        If Integer.TryParse(Out_Quality, Out_Quality_Level) Then
+            CheckBox3.Checked = True
+            NumericUpDown1.Value = Out_Quality_Level
+            TrackBar3.Value = Out_Quality_Level
+        Else
+            Dim Out_Video_Bitrate_Value As Decimal = NumericUpDown3.Value
+            CheckBox3.Checked = False
+            NumericUpDown3.Value = Out_Video_Bitrate_Value
+        End If
+
         ComboBox3.Items.Clear()
         ComboBox3.Items.AddRange(Output_Aspect_ratio)
 
@@ -578,15 +593,17 @@ Partial Public Class Form1
 
         ComboBox_Sort(ComboBox12, ComboBox12.Items.Count, ComboBox12.Text)
 
-        ' Unlike the other boxes, channels have no stored output value to restore. The selection
-        ' always ends on the source's channel, either the tagged list item or a newly appended
-        ' tagged item.
+        ' The source's channel is tagged, or appended tagged, and selected. The row's stored
+        ' channel then takes the selection when the list holds it.
         If ComboBox13.FindStringExact(Sauce_Channel) > -1 And ComboBox13.FindStringExact(Sauce_Channel & Space(2) & msg44) = -1 Then
             ComboBox13.Items.Item(ComboBox13.FindStringExact(Sauce_Channel)) = Sauce_Channel & Space(2) & msg44
             ComboBox13.SelectedIndex = ComboBox13.FindStringExact(Sauce_Channel)
         Else
             ComboBox13.Items.Add(Sauce_Channel & Space(2) & msg44)
             ComboBox13.SelectedIndex = ComboBox13.Items.Count - 1
+        End If
+        If ComboBox13.FindStringExact(Out_Channel) > -1 Then
+            ComboBox13.SelectedIndex = ComboBox13.FindStringExact(Out_Channel)
         End If
 
         Dim Output1 As String
@@ -667,10 +684,6 @@ Partial Public Class Form1
         DataGridView1.SelectedRows(0).Cells(4).Value = Output1
         DataGridView1.SelectedRows(0).Cells(5).Value = Output2
         DataGridView1.SelectedRows(0).Cells(6).Value = Output3
-        ' The quality checkbox and slider are reset only after the summaries are written, so the
-        ' row keeps the values read before the reset.
-        CheckBox3.Checked = False
-        TrackBar3.Value = TrackBar3.Minimum
         Output_settings_change_flg = True
     End Sub
 

@@ -105,6 +105,16 @@ Partial Public Class Form1
     Dim Out_Aspect_rate As String
 
     ''' <summary>
+    ''' Output quality level
+    ''' </summary>
+    Dim Out_Quality As String
+
+    ''' <summary>
+    ''' Output channels
+    ''' </summary>
+    Dim Out_Channel As String
+
+    ''' <summary>
     ''' Number of conversions
     ''' </summary>
     Dim Conversion_Count As Integer

@@ -62,6 +62,27 @@ Public Class ConvertTests
     End Sub
 
     <Fact>
+    Public Sub A_quality_level_and_a_channel_count_reach_ffmpeg_beside_a_bit_rate()
+        Using Form As Form1 = Start_Form()
+            Add_Videos(Form, Clip("clipA.mp4"), Clip("clipB.mp4", "640x360", 30, Channels:=2))
+            Click_Row(Form, 0)
+            Form.ComboBox10.SelectedItem = "500"
+            Click_Row(Form, 1)
+            Form.CheckBox3.Checked = True
+            Form.ComboBox13.SelectedItem = "1 channel"
+            Dim Folder As String = Temp_Folder("out")
+            Convert(Form, Folder)
+
+            Dim Records As String() = File.ReadAllText(Application_Data_Path & ConversionLog).Split({"No.;"}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Contains("Video_Bit_rate;-b:v 500k", Records(0))
+            Assert.Contains("Quality;-crf 23", Records(1))
+            Assert.Contains("Channel;-ac 1", Records(1))
+            Assert.Equal("1", Media_Info(Path.Combine(Folder, "LANRELIA_001_clipB.mp4"), "Audio;%Channels%"))
+            Assert.Contains("Quality Level Adjustment : 23", Form.DataGridView1.Rows(1).Cells(5).Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub A_magnification_filter_runs_its_own_pass()
         Using Form As Form1 = Start_Form()
             Add_Videos(Form, Clip("clipA.mp4"))
