@@ -792,8 +792,8 @@ Partial Public Class Form1
                     Dim lines2 As String()
 
                     ' Cells(4) holds the planned video settings as lines of label and value.
-                    ' Cells(5) holds quality level, letterbox and filter, Cells(6) the audio settings, and
-                    ' Cells(7) the source path.
+                    ' Cells(5) holds quality level, letterbox and filter, Cells(6) the audio
+                    ' settings, and Cells(7) the source path.
                     lines2 = DataGridView1.SelectedRows(0).Cells(4).Value.Split(vbCrLf)
 
                     For Each path_W As String In lines2
