@@ -48,9 +48,9 @@ Partial Public Class Form1
                 Dim Tmp As String
 
 
-                ' Thumbnails are named after the source file name alone, so two sources with the
-                ' same name in different folders map to one thumbnail file.
-                ThumbFile = PngPath & Path.GetFileNameWithoutExtension(DataGridView1.Rows(n).Cells(7).Value) & ".PNG"
+                ' Thumbnails are named after the source file name and a hash of its full path, so
+                ' two sources with the same name in different folders keep their own thumbnails.
+                ThumbFile = PngPath & Path.GetFileNameWithoutExtension(DataGridView1.Rows(n).Cells(7).Value) & "_" & DataGridView1.Rows(n).Cells(7).Value.GetHashCode().ToString("X8") & ".PNG"
 
                 Using p As Process = New Process()
                     p.StartInfo.FileName = MediaInfo
@@ -123,17 +123,19 @@ Partial Public Class Form1
                 If File.Exists(ThumbFile) = True Then
                     Dim png As Image
 
-                    Dim fs As FileStream = New FileStream(ThumbFile, FileMode.Open, FileAccess.Read)
+                    Using fs As FileStream = New FileStream(ThumbFile, FileMode.Open, FileAccess.Read)
 
-                    ' A zero-length file leaves the placeholder image in column 0 and the state at
-                    ' "#".
-                    If fs.Length > 0 Then
-                        png = Image.FromStream(fs)
-                        fs.Close()
-                        fs.Dispose()
-                        DataGridView1.Rows(n).Cells(0).Value = png
-                        DataGridView1.Rows(n).Cells(8).Value = "*"
-                    End If
+                        ' A zero-length file leaves the placeholder image in column 0 and the state
+                        ' at "#". The image is copied, because one read from a stream needs that
+                        ' stream open as long as it lives, and the stream closes at End Using.
+                        If fs.Length > 0 Then
+                            Using Decoded As Image = Image.FromStream(fs)
+                                png = New Bitmap(Decoded)
+                            End Using
+                            DataGridView1.Rows(n).Cells(0).Value = png
+                            DataGridView1.Rows(n).Cells(8).Value = "*"
+                        End If
+                    End Using
                 End If
             End If
         End If
@@ -508,6 +510,9 @@ Partial Public Class Form1
             If lines = Nothing Or lines = "" Then
                 ' MediaInfo printing nothing means it could not read the file, and no row is
                 ' added.
+                If (RichTextBox1.TextLength <> 0) Then
+                    RichTextBox1.Text = RichTextBox1.Text + vbCrLf
+                End If
                 RichTextBox1.Text = RichTextBox1.Text + Corrupt_File + name_String + File_Path
             Else
 

@@ -502,7 +502,9 @@ Partial Public Class Form1
                         'start timer
                         sw.Start()
 
-                    Loop Until prcFFMPEG.HasExited And strFFOUT = Nothing Or strFFOUT = ""
+                        ' Is Nothing, unlike = Nothing, is not true for a blank line, so only the
+                        ' end of the stream ends the loop and ffmpeg never stalls on a full pipe.
+                    Loop Until prcFFMPEG.HasExited And strFFOUT Is Nothing
 
                     Invoke(New MethodInvoker(Sub()
                     ToolStripStatusLabel3.Text = Msg34
@@ -659,7 +661,7 @@ Partial Public Class Form1
                     'start timer
                     sw.Start()
 
-                Loop Until prcFFMPEG.HasExited And strFFOUT = Nothing Or strFFOUT = ""
+                Loop Until prcFFMPEG.HasExited And strFFOUT Is Nothing
 
                 Invoke(New MethodInvoker(Sub()
                 ToolStripStatusLabel3.Text = Msg80

@@ -554,11 +554,11 @@ Partial Public Class Form1
 
                     '▼-----Outline/General-Video/Audio-----------(2023.03.16)-----▼------------------------------
 
-                    If IO.File.Exists(TempFolder & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(RemoteSourceFile) & ".PNG") Then
-                        ' The thumbnail is looked up in TempFolder by base name only, so sources
-                        ' that differ only in folder or extension share one PNG. When none exists,
-                        ' ImageList1's first image is shown.
-                        PictureBox1.ImageLocation = TempFolder & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(RemoteSourceFile) & ".PNG"
+                    If IO.File.Exists(TempFolder & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(RemoteSourceFile) & "_" & RemoteSourceFile.GetHashCode().ToString("X8") & ".PNG") Then
+                        ' The thumbnail is looked up in TempFolder by base name and the hash of the
+                        ' full path, the name BackgroundWorker2_ProgressChanged gives it. When none
+                        ' exists, ImageList1's first image is shown.
+                        PictureBox1.ImageLocation = TempFolder & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(RemoteSourceFile) & "_" & RemoteSourceFile.GetHashCode().ToString("X8") & ".PNG"
                     Else
                         PictureBox1.Image = ImageList1.Images.Item(0)
                     End If
@@ -1188,6 +1188,9 @@ Partial Public Class Form1
                 ' Everything else ends here, including a failure to start the analyzer and errors
                 ' while parsing. Each handler resets the cursor before showing its message.
                 MessageBox.Show(Error2_Str & vbCrLf & ex5.Message, ERROR_Str, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                ' The list hidden while loading is shown again, after an error too.
+                ListView1.Visible = True
             End Try
         End If
 

@@ -476,7 +476,7 @@ Partial Public Class Form1
             ComboBox6.SelectedIndex = ComboBox6.Items.Count - 1
         ElseIf ComboBox6.SelectedIndex = -1 Then
             Dim index As Integer = -1
-            Dim num As Integer
+            Dim num As Integer = -1
             Dim min As Double = 9999999999
             Dim w As Double = 0
             Dim h As Double = 0
@@ -508,9 +508,10 @@ Partial Public Class Form1
                     num = index
                 End If
             Next
+            ' An empty list, as for a codec name with no Max_resolution row, leaves no selection.
             If num <> -1 Then
                 ComboBox6.SelectedIndex = num
-            Else
+            ElseIf ComboBox6.Items.Count > 0 Then
                 ComboBox6.SelectedIndex = 0
             End If
         End If
@@ -597,7 +598,7 @@ Partial Public Class Form1
         ' channel then takes the selection when the list holds it.
         If ComboBox13.FindStringExact(Sauce_Channel) > -1 And ComboBox13.FindStringExact(Sauce_Channel & Space(2) & msg44) = -1 Then
             ComboBox13.Items.Item(ComboBox13.FindStringExact(Sauce_Channel)) = Sauce_Channel & Space(2) & msg44
-            ComboBox13.SelectedIndex = ComboBox13.FindStringExact(Sauce_Channel)
+            ComboBox13.SelectedIndex = ComboBox13.FindStringExact(Sauce_Channel & Space(2) & msg44)
         Else
             ComboBox13.Items.Add(Sauce_Channel & Space(2) & msg44)
             ComboBox13.SelectedIndex = ComboBox13.Items.Count - 1

@@ -464,7 +464,7 @@ Partial Public Class Form1
             ElseIf El.IndexOf(Str_Msg158) <> -1 Then
                 Asp_Rate_Temp_Str = El.Replace(Str_Msg158, "") 'Display aspect ratio : X:Y
             ElseIf El.IndexOf(Str_Msg166) <> -1 Then
-                Res_Temp_Str = El.Replace(Str_Msg158, "") 'Resolution : XXXXX
+                Res_Temp_Str = El.Replace(Str_Msg166, "") 'Resolution : XXXXX
             End If
         Next
 
@@ -717,14 +717,14 @@ Partial Public Class Form1
                 If Double.TryParse(S_a, Num_a) Then
                     i += 1
                     ' Zero padding to 12 digits makes the string sort follow numeric order.
-                    ' Example: "000000000800" sorts before "000000001200". Fractions are rounded
-                    ' by this format, so 29.97 becomes 30.
-                    S_Values(i) = Num_a.ToString("000000000000") & " " & Str_Msg44
+                    ' Example: "000000000800" sorts before "000000001200". Fractions are kept,
+                    ' so 29.97 becomes "000000000029.97" and still sorts before 30.
+                    S_Values(i) = Num_a.ToString("000000000000.##########") & " " & Str_Msg44
                 End If
             Else
                 If Double.TryParse(S_a, Num_b) Then
                     i += 1
-                    S_Values(i) = Num_b.ToString("000000000000")
+                    S_Values(i) = Num_b.ToString("000000000000.##########")
                 End If
             End If
         Next

@@ -155,52 +155,52 @@ Partial Public Class Form1
             ' counts the entries read.
             ReDim Message(Message_Count)
             ReDim Msg_String(Message_Count)
-            Dim sr As New StreamReader(Ini_file_path, System.Text.Encoding.GetEncoding("UTF-8"))
-            While sr.Peek() > -1
-                Dim line As String = sr.ReadLine
-                ' Lines of two characters or fewer are skipped, so a header needs at least one
-                ' character between the brackets.
-                If line.Length > 2 Then
-                    ' A bracketed line starts a new section. Key lines before the first header, or
-                    ' under other sections, are ignored.
-                    If line.Substring(0, 1).Equals("[") And line.Substring(line.Length - 1, 1).Equals("]") Then
-                        MC_String = line
-                    ElseIf MC_String = "[Form1.Designer]" And line.IndexOf("="c) <> -1 Then
-                        If line.IndexOf("="c) > -1 And line.IndexOf("."c) > -1 Then
-                            ' A key has the form Name.Property=Text. Only the parts before a
-                            ' second "=" or a second "." are used, so the text itself cannot
-                            ' contain "=".
-                            Dim SS() As String = line.Split("=")
-                            Dim SS2() As String = SS(0).Split(".")
-                            ' Controls.Find searches nested controls too, and a match gets its
-                            ' Text set whatever property the key names. Menu items, toolbar items,
-                            ' grid columns, list view headers and the form itself are not in
-                            ' Controls, so their entries are only stored here and applied after
-                            ' the file is read.
-                            Dim ctls() As Control = Me.Controls.Find(SS2(0), True)
-                            If ctls.Length > 0 Then
-                                ctls(0).Text = SS(1).Trim
-                            Else
-                                Array.Resize(Control_Name_Array, Control_Name_Array.Length + 1)
-                                Array.Resize(Property_Name_Array, Property_Name_Array.Length + 1)
-                                Array.Resize(Text_Name_Array, Text_Name_Array.Length + 1)
-                                Control_Name_Array(Index) = SS2(0).Trim
-                                Property_Name_Array(Index) = SS2(1).Trim
-                                Text_Name_Array(Index) = SS(1).Trim
-                                Index += 1
+            Using sr As New StreamReader(Ini_file_path, System.Text.Encoding.GetEncoding("UTF-8"))
+                While sr.Peek() > -1
+                    Dim line As String = sr.ReadLine
+                    ' Lines of two characters or fewer are skipped, so a header needs at least one
+                    ' character between the brackets.
+                    If line.Length > 2 Then
+                        ' A bracketed line starts a new section. Key lines before the first header,
+                        ' or under other sections, are ignored.
+                        If line.Substring(0, 1).Equals("[") And line.Substring(line.Length - 1, 1).Equals("]") Then
+                            MC_String = line
+                        ElseIf MC_String = "[Form1.Designer]" And line.IndexOf("="c) <> -1 Then
+                            If line.IndexOf("="c) > -1 And line.IndexOf("."c) > -1 Then
+                                ' A key has the form Name.Property=Text. Only the parts before a
+                                ' second "=" or a second "." are used, so the text itself cannot
+                                ' contain "=".
+                                Dim SS() As String = line.Split("=")
+                                Dim SS2() As String = SS(0).Split(".")
+                                ' Controls.Find searches nested controls too, and a match gets its
+                                ' Text set whatever property the key names. Menu items, toolbar
+                                ' items, grid columns, list view headers and the form itself are not
+                                ' in Controls, so their entries are only stored here and applied
+                                ' after the file is read.
+                                Dim ctls() As Control = Me.Controls.Find(SS2(0), True)
+                                If ctls.Length > 0 Then
+                                    ctls(0).Text = SS(1).Trim
+                                Else
+                                    Array.Resize(Control_Name_Array, Control_Name_Array.Length + 1)
+                                    Array.Resize(Property_Name_Array, Property_Name_Array.Length + 1)
+                                    Array.Resize(Text_Name_Array, Text_Name_Array.Length + 1)
+                                    Control_Name_Array(Index) = SS2(0).Trim
+                                    Property_Name_Array(Index) = SS2(1).Trim
+                                    Text_Name_Array(Index) = SS(1).Trim
+                                    Index += 1
+                                End If
                             End If
+                        ElseIf MC_String = "[Message]" And line.IndexOf("="c) <> -1 Then
+                            Dim SS() As String = line.Split("=")
+                            Array.Resize(Message, Message.Length + 1)
+                            Array.Resize(Msg_String, Msg_String.Length + 1)
+                            Message(Message_Count) = SS(0).Trim
+                            Msg_String(Message_Count) = SS(1).Trim
+                            Message_Count += 1
                         End If
-                    ElseIf MC_String = "[Message]" And line.IndexOf("="c) <> -1 Then
-                        Dim SS() As String = line.Split("=")
-                        Array.Resize(Message, Message.Length + 1)
-                        Array.Resize(Msg_String, Msg_String.Length + 1)
-                        Message(Message_Count) = SS(0).Trim
-                        Msg_String(Message_Count) = SS(1).Trim
-                        Message_Count += 1
                     End If
-                End If
-            End While
-            sr.Close()
+                End While
+            End Using
             ' Array.IndexOf returns the first match, so when a name appears twice in the file, the
             ' earlier entry wins for all the lookups below.
             ret = Array.IndexOf(Control_Name_Array, Name)

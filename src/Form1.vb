@@ -400,6 +400,12 @@ Partial Public Class Form1
 
             Dim cb11t As String = ComboBox11.Text.Replace(Space(2) & original, "")
             If Integer.TryParse(cb11t, num) Then
+                ' Clamped as the sampling rate is, since a Value outside Minimum..Maximum throws.
+                If num > NumericUpDown4.Maximum Then
+                    num = NumericUpDown4.Maximum
+                ElseIf num < NumericUpDown4.Minimum Then
+                    num = NumericUpDown4.Minimum
+                End If
                 If NumericUpDown4.Value <> num Then
                     NumericUpDown4.Value = num
                 End If
@@ -489,12 +495,12 @@ Partial Public Class Form1
             ' SelectedIndex decides what stays selected.
             ComboBox7.Items.Clear()
             ComboBox7.Items.AddRange(Output_Frame_rate)
-            Dim cb7 As Integer = ComboBox7.FindStringExact(Out_Frame_rate)
+            Dim cb7 As Integer = ComboBox7.FindStringExact(Sauce_Frame_rate)
             If cb7 > -1 Then
-                ComboBox7.Items(cb7) = Out_Frame_rate & Space(2) & original
+                ComboBox7.Items(cb7) = Sauce_Frame_rate & Space(2) & original
                 ComboBox7.SelectedIndex = cb7
             Else
-                ComboBox7.Items.Add(Out_Frame_rate & Space(2) & original)
+                ComboBox7.Items.Add(Sauce_Frame_rate & Space(2) & original)
                 ComboBox7.SelectedIndex = ComboBox7.Items.Count - 1
             End If
             Dim cb11 As Integer = ComboBox7.FindStringExact(NumericUpDown2.Value.ToString)

@@ -27,6 +27,22 @@ Public Class AddVideoTests
     End Sub
 
     <Fact>
+    Public Sub A_clip_too_short_for_a_thumbnail_keeps_the_placeholder_and_frees_the_file()
+        Using Form As Form1 = Start_Form()
+            ' Its one frame lies before the seek point, so ffmpeg writes an empty thumbnail file.
+            Dim One_Frame As String = Path.Combine(Temp_Folder("one"), "one.mp4")
+            Tool("ffmpeg", "-v error -f lavfi -i testsrc=size=320x240 -f lavfi -i sine -frames:v 1 -t 1 -pix_fmt yuv420p """ & One_Frame & """")
+            Add_Videos(Form, One_Frame)
+
+            Assert.Equal("#", Form.DataGridView1.Rows(0).Cells(8).Value)
+            Dim Thumbnail As String = Path.Combine(TempFolder, "one_" & One_Frame.GetHashCode().ToString("X8") & ".PNG")
+            Assert.Equal(0, New FileInfo(Thumbnail).Length)
+            Using Exclusive As New FileStream(Thumbnail, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Clicking_a_row_shows_its_details_preview_and_settings()
         Using Form As Form1 = Start_Form()
             Add_Videos(Form, Clip("clipA.mp4"), Clip("clipB.mp4", "640x360", 30, Channels:=2))
@@ -40,7 +56,7 @@ Public Class AddVideoTests
             Assert.Contains("Video", Groups)
             Assert.Contains("Audio", Groups)
             Assert.Equal(Clip("clipB.mp4"), Form.ListView1.Items(0).SubItems(1).Text)
-            Assert.EndsWith("clipB.PNG", Form.PictureBox1.ImageLocation)
+            Assert.EndsWith("clipB_" & Clip("clipB.mp4").GetHashCode().ToString("X8") & ".PNG", Form.PictureBox1.ImageLocation)
             Assert.Equal(30D, Form.NumericUpDown2.Value)
             Assert.Equal("30  < Original >", Form.ComboBox7.Text)
             Assert.Equal("nHD (640x360)  < Original >", Form.ComboBox6.Text)

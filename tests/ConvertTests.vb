@@ -49,6 +49,9 @@ Public Class ConvertTests
             Click_Row(Form, 0)
             Form.ComboBox6.SelectedItem = "VGA (640x480)"
             Form.ComboBox12.SelectedItem = "22050"
+            ' libx265 writes a blank line to standard error before ffmpeg ends.
+            Click_Row(Form, 1)
+            Form.ComboBox8.SelectedItem = "libx265"
             Form.DataGridView1.SelectAll()
             Dim Folder As String = Temp_Folder("out")
             Convert(Form, Folder)
@@ -56,7 +59,8 @@ Public Class ConvertTests
             Dim Output As String = Path.Combine(Folder, "LANRELIA_001_clipA.mp4")
             Assert.Equal("640x480", Media_Info(Output, "Video;%Width%x%Height%"))
             Assert.Equal("22050", Media_Info(Output, "Audio;%SamplingRate%"))
-            Assert.Equal("640x360", Media_Info(Path.Combine(Folder, "LANRELIA_001_clipB.mp4"), "Video;%Width%x%Height%"))
+            Assert.Equal("640x360 HEVC", Media_Info(Path.Combine(Folder, "LANRELIA_001_clipB.mp4"), "Video;%Width%x%Height% %Format%"))
+            Assert.Null(Field(Form, "strFFOUT"))
             Assert.Contains("Sampling_rate;-ar 22050", File.ReadAllText(Application_Data_Path & ConversionLog))
         End Using
     End Sub

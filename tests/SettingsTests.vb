@@ -71,9 +71,9 @@ Public Class SettingsTests
     <Fact>
     Public Sub ComboBox_Sort_orders_by_number_keeps_the_marker_and_drops_text()
         Using Form As Form1 = Start_Form()
-            Form.ComboBox7.Items.AddRange(New Object() {"60", "25  < Original >", "abc", "120", "30"})
+            Form.ComboBox7.Items.AddRange(New Object() {"60", "25  < Original >", "abc", "120", "30", "29.97"})
             Run(Form, "ComboBox_Sort", Form.ComboBox7, Form.ComboBox7.Items.Count, "60")
-            Assert.Equal(New Object() {"25  < Original >", "30", "60", "120"}, Form.ComboBox7.Items.Cast(Of Object).ToArray())
+            Assert.Equal(New Object() {"25  < Original >", "29.97", "30", "60", "120"}, Form.ComboBox7.Items.Cast(Of Object).ToArray())
             Assert.Equal("60", Form.ComboBox7.Text)
 
             Run(Form, "ComboBox_Sort", Form.ComboBox7, Form.ComboBox7.Items.Count, "24")
@@ -93,6 +93,33 @@ Public Class SettingsTests
             Click_Row(Form, 0)
             Assert.Contains("FHD (1920x1080)", Form.ComboBox6.Items.Cast(Of String))
             Assert.DoesNotContain("QHD (2560x1440)", Form.ComboBox6.Items.Cast(Of String))
+
+            ' A typed codec name has no limit, so another aspect ratio than the source's lists
+            ' nothing, and the row is still loaded.
+            Form.ComboBox4.Text = "HEVC"
+            Form.ComboBox3.SelectedItem = "4:3"
+            Using Closer As New Dialog_Closer()
+                Click_Row(Form, 0)
+                Application.DoEvents()
+                Assert.Empty(Closer.Closed)
+            End Using
+            Assert.Empty(Form.ComboBox6.Items)
+            Assert.True(Form.ListView1.Visible)
+            Form.ComboBox7.SelectedItem = "24"
+            Assert.Contains("Frame rate : 24", Form.DataGridView1.Rows(0).Cells(4).Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_typed_audio_bit_rate_beyond_its_box_is_held_at_the_box_limit()
+        Using Form As Form1 = Start_Form()
+            Add_Videos(Form, Clip("clipA.mp4"))
+            Click_Row(Form, 0)
+            Form.TabControl1.SelectedTab = Form.TabPage3
+            Form.ComboBox11.Focus()
+            Form.ComboBox11.Text = "10000"
+            Assert.Equal(9999D, Form.NumericUpDown4.Value)
+            Assert.Contains("Bit rate : 9999", Form.DataGridView1.Rows(0).Cells(6).Value)
         End Using
     End Sub
 
