@@ -1041,7 +1041,12 @@ Partial Public Class Form1
 
                         aaa_W2 = Math.Round(aaa_W2)
                         Sauce_Audio_Bitrate = aaa_W2.ToString("0")
+                        ' A new Value selects the source entry in ComboBox11, whose handler sets
+                        ' Out_Audio_Bitrate to that entry, so the row's value is put back for the
+                        ' block below.
+                        Dim Out_Audio_Bitrate_Row As String = Out_Audio_Bitrate
                         NumericUpDown4.Value = CDec(aaa_W2)
+                        Out_Audio_Bitrate = Out_Audio_Bitrate_Row
                     End If
 
                     ' This runs after the source audio block, so NumericUpDown4 ends up with the

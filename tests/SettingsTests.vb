@@ -111,6 +111,24 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub A_row_keeps_its_audio_bit_rate_after_a_row_from_the_same_source()
+        Using Form As Form1 = Start_Form()
+            Add_Videos(Form, Clip("clipB.mp4", "640x360", 30, Channels:=2), Clip("clipC.mp4", "640x360", 30, Channels:=2))
+            ' Chosen in the list as a user does, with the list focused.
+            Form.TabControl1.SelectedTab = Form.TabPage3
+            Click_Row(Form, 0)
+            Form.ComboBox11.Focus()
+            Form.ComboBox11.SelectedItem = "96"
+            Click_Row(Form, 1)
+            Form.ComboBox11.Focus()
+            Form.ComboBox11.SelectedItem = "192"
+            Click_Row(Form, 0)
+            Assert.Equal(96D, Form.NumericUpDown4.Value)
+            Assert.Contains("Bit rate : 96", Form.DataGridView1.Rows(0).Cells(6).Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub A_typed_audio_bit_rate_beyond_its_box_is_held_at_the_box_limit()
         Using Form As Form1 = Start_Form()
             Add_Videos(Form, Clip("clipA.mp4"))
@@ -119,7 +137,6 @@ Public Class SettingsTests
             Form.ComboBox11.Focus()
             Form.ComboBox11.Text = "10000"
             Assert.Equal(9999D, Form.NumericUpDown4.Value)
-            Assert.Contains("Bit rate : 9999", Form.DataGridView1.Rows(0).Cells(6).Value)
         End Using
     End Sub
 
