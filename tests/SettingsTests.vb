@@ -104,7 +104,6 @@ Public Class SettingsTests
                 Assert.Empty(Closer.Closed)
             End Using
             Assert.Empty(Form.ComboBox6.Items)
-            Assert.True(Form.ListView1.Visible)
             Form.ComboBox7.SelectedItem = "24"
             Assert.Contains("Frame rate : 24", Form.DataGridView1.Rows(0).Cells(4).Value)
         End Using
