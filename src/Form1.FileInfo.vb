@@ -19,7 +19,6 @@ Partial Public Class Form1
         If DataGridView1.Rows.GetRowCount(DataGridViewElementStates.Selected) = 0 Then
             ListView1.Items.Clear()
         Else
-            'mkv,avi,av1, など (font-Data_Step_2)-(2023.06.21)
             Sauce_Resolution_W = ""
             ' These fields, with Sauce_Resolution_W just above, are reset for every selection. A
             ' key missing from this file's analyzer output then leaves "" instead of the previous
@@ -42,7 +41,6 @@ Partial Public Class Form1
 
             Dim Find_Index As Integer
 
-            '---ＭＳ　Ｐゴシック騒動----------(2022.04.15)-----▼------------------------------
             'ファイル・フォルダエラー関連 Msg15,16,17,18,19,21,25-----------
             Dim FNF_Str As String
             ' Message holds the text keys and Msg_String holds the texts at the same index, so
@@ -102,9 +100,7 @@ Partial Public Class Form1
             Else
                 NotFound_Str = "The folder was not found."
             End If
-            '---ＭＳ　Ｐゴシック騒動----------(2022.04.15)-----▲------------------------------
 
-            '< Original >--------(2022.04.24)-----▼------------------------------
             Dim ORG_STR As String
             ' A planned value made only of this marker ends up taking the source file's value.
             Find_Index = Array.IndexOf(Message, "Msg44")
@@ -113,9 +109,7 @@ Partial Public Class Form1
             Else
                 ORG_STR = "< Original >"
             End If
-            '< Original >--------(2022.04.24)-----▲------------------------------
 
-            'Outline/General-Video/Audio-----------(2023.03.16)-----▼------------------------------
             Dim File_Path_STR As String
             Find_Index = Array.IndexOf(Message, "Msg77")
             If Find_Index <> (-1) Then
@@ -536,13 +530,13 @@ Partial Public Class Form1
             End If
 
             Try
-                Dim RemoteSourceFile As String
+                Dim Selected_File As String
                 ' Only the first selected row is read, even when several are selected.
-                RemoteSourceFile = DataGridView1.SelectedRows(0).Cells(7).Value
+                Selected_File = DataGridView1.SelectedRows(0).Cells(7).Value
 
                 ' When the file is gone, no analyzer runs and nothing else is loaded. The message
                 ' box and status text are the only changes.
-                If Not IO.File.Exists(RemoteSourceFile) Then
+                If Not IO.File.Exists(Selected_File) Then
                     MessageBox.Show(FNF_Str + vbCrLf + MovedDeleted_Str, ERROR_Str, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ToolStripStatusLabel2.Text = NotFound_Str
                 Else
@@ -552,13 +546,11 @@ Partial Public Class Form1
                     ListView1.Visible = False
                     ListView1.Items.Clear()
 
-                    '▼-----Outline/General-Video/Audio-----------(2023.03.16)-----▼------------------------------
-
-                    If IO.File.Exists(TempFolder & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(RemoteSourceFile) & "_" & RemoteSourceFile.GetHashCode().ToString("X8") & ".PNG") Then
+                    If IO.File.Exists(TempFolder & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(Selected_File) & "_" & Selected_File.GetHashCode().ToString("X8") & ".PNG") Then
                         ' The thumbnail is looked up in TempFolder by base name and the hash of the
                         ' full path, the name BackgroundWorker2_ProgressChanged gives it. When none
                         ' exists, ImageList1's first image is shown.
-                        PictureBox1.ImageLocation = TempFolder & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(RemoteSourceFile) & "_" & RemoteSourceFile.GetHashCode().ToString("X8") & ".PNG"
+                        PictureBox1.ImageLocation = TempFolder & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(Selected_File) & "_" & Selected_File.GetHashCode().ToString("X8") & ".PNG"
                     Else
                         PictureBox1.Image = ImageList1.Images.Item(0)
                     End If
@@ -573,7 +565,7 @@ Partial Public Class Form1
                         myProcess.StartInfo.UseShellExecute = False
                         ' The argument is a space, then Quote, the path and Quote again. Nothing
                         ' else in the path is escaped.
-                        myProcess.StartInfo.Arguments = String.Format(" {0}{1}{0}", Quote, RemoteSourceFile)
+                        myProcess.StartInfo.Arguments = String.Format(" {0}{1}{0}", Quote, Selected_File)
                         myProcess.Start()
                         ' ReadToEnd blocks the UI thread until the analyzer closes its output.
                         ' There is no timeout, which is why the wait cursor is set first. Standard
@@ -585,13 +577,13 @@ Partial Public Class Form1
                     Dim lines As String()
                     ' Each piece is trimmed before use, so a CR or LF left by the split never
                     ' reaches a key, a value or Outline_W.
-                    lines = output.Split(vbLf) '+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                    lines = output.Split(vbLf)
 
                     Dim Outline_W As String = ""
 
                     ' The file path is added first, so it heads the General section ahead of the
                     ' analyzer's own keys.
-                    AddNewLVItem(File_Path_STR, RemoteSourceFile, "General") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                    AddNewLVItem(File_Path_STR, Selected_File, "General")
 
                     For Each line1 As String In lines
                         ' Lines without a colon are section headers or blank lines. A blank line
@@ -607,179 +599,179 @@ Partial Public Class Form1
                         Else
                             '見つかったとき
 
-                            Dim aaa As String
-                            Dim bbb As String
+                            Dim Key As String
+                            Dim Value As String
 
                             ' The line is cut at the first colon only, so values that contain
                             ' colons, such as a 16:9 aspect ratio or a time, keep them. Find_Index
                             ' - 1 drops the character just before the colon, so a key is
                             ' recognised only when a space separates it from the colon.
-                            aaa = line1.Substring(0, Find_Index - 1)
-                            aaa = aaa.Trim
+                            Key = line1.Substring(0, Find_Index - 1)
+                            Key = Key.Trim
                             ' The value is everything after the first colon, trimmed. For example,
                             ' "Width : 1 920 pixels" gives "1 920 pixels".
-                            bbb = line1.Substring(Find_Index + 1, line1.Length - (Find_Index) - 1)
-                            bbb = bbb.Trim
+                            Value = line1.Substring(Find_Index + 1, line1.Length - (Find_Index) - 1)
+                            Value = Value.Trim
                             ' Keys are compared with the analyzer's English labels, exact in text
                             ' and case. The localized *_STR text is only what the list shows. A
                             ' key with no Case is ignored.
                             If Outline_W = "General" Then
-                                Select Case aaa
+                                Select Case Key
                                     Case "Format"
                                         'フォーマット
-                                        AddNewLVItem(Format_STR, bbb, "General") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Format_STR, Value, "General")
                                     Case "Format/Info"
                                         'フォーマット/情報
-                                        AddNewLVItem(Format_Info_STR, bbb, "General") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Format_Info_STR, Value, "General")
                                     Case "File size"
                                         'ファイルサイズ
-                                        AddNewLVItem(File_Size_STR, bbb, "General") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(File_Size_STR, Value, "General")
                                     Case "Duration"
                                         '持続時間
-                                        AddNewLVItem(Duration_STR, bbb, "General") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Duration_STR, Value, "General")
                                     Case "Frame rate"
                                         'フレームレート
-                                        AddNewLVItem(Frame_rate_STR, bbb, "General") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Frame_rate_STR, Value, "General")
                                     Case "Writing application"
                                         '書き込みアプリケーション
-                                        AddNewLVItem(Writing_application_STR, bbb, "General") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Writing_application_STR, Value, "General")
                                 End Select
 
                             ElseIf Outline_W = "Video" Then
-                                Select Case aaa
+                                Select Case Key
                                     Case "Format"   'フォーマット
-                                        AddNewLVItem(Format_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Format_STR, Value, "Video")
                                     Case "Format/Info"  'フォーマット/情報
-                                        AddNewLVItem(Format_Info_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Format_Info_STR, Value, "Video")
                                     Case "Format profile"   'フォーマットプロファイル
-                                        AddNewLVItem(Format_profile_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Format_profile_STR, Value, "Video")
                                     Case "Format settings"  'フォーマット設定
-                                        AddNewLVItem(Format_settings_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Format_settings_STR, Value, "Video")
                                     Case "Format settings, CABAC"   'フォーマット設定、CABAC
-                                        AddNewLVItem(Format_settings_CABAC_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Format_settings_CABAC_STR, Value, "Video")
                                     Case "Format settings, Reference frames"    'フォーマット設定、参照によるサンプル
-                                        AddNewLVItem(Format_settings_Reference_frames_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Format_settings_Reference_frames_STR, Value, "Video")
                                     Case "Codec ID" 'コーデックID
-                                        AddNewLVItem(Codec_ID_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Codec_ID_STR, Value, "Video")
                                     Case "Codec ID/Info"    'コーデックID/情報
-                                        AddNewLVItem(Codec_ID_Info_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Codec_ID_Info_STR, Value, "Video")
                                     Case "Duration" '持続時間
-                                        AddNewLVItem(Duration_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Duration_STR, Value, "Video")
                                     Case "Bit rate" 'ビットレート
-                                        AddNewLVItem(Bit_rate_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Bit_rate_STR, Value, "Video")
                                         ' Kept with its unit and spaces. It becomes a whole kb/s
                                         ' figure only after the output values have been read.
-                                        Sauce_Video_Bitrate = bbb
+                                        Sauce_Video_Bitrate = Value
                                     Case "Width"    '幅
-                                        AddNewLVItem(Width_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
-                                        Sauce_Resolution_W = bbb
+                                        AddNewLVItem(Width_STR, Value, "Video")
+                                        Sauce_Resolution_W = Value
                                         ' Removing "pixels" and then every space turns "1 920
                                         ' pixels" into "1920", the form used to build the "WxH"
                                         ' fallback resolution.
                                         Sauce_Resolution_W = Sauce_Resolution_W.Replace("pixels", "")  'テキスト置換(文字列)
                                         Sauce_Resolution_W = Sauce_Resolution_W.Replace(" ", "")  'テキスト置換(文字列)
                                     Case "Height"   '高さ
-                                        AddNewLVItem(Height_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
-                                        Sauce_Resolution_H = bbb
+                                        AddNewLVItem(Height_STR, Value, "Video")
+                                        Sauce_Resolution_H = Value
                                         Sauce_Resolution_H = Sauce_Resolution_H.Replace("pixels", "")  'テキスト置換(文字列)
                                         Sauce_Resolution_H = Sauce_Resolution_H.Replace(" ", "")  'テキスト置換(文字列)
                                     Case "Display aspect ratio" '表示のアスペクト比
-                                        AddNewLVItem(Display_aspect_ratio_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
-                                        Sauce_Aspect_rate = bbb
+                                        AddNewLVItem(Display_aspect_ratio_STR, Value, "Video")
+                                        Sauce_Aspect_rate = Value
                                         ' Only the spaces go; the ratio keeps its colon, e.g.
                                         ' "16:9".
                                         Sauce_Aspect_rate = Sauce_Aspect_rate.Replace(" ", "")  'テキスト置換(文字列)
                                     Case "FrameCount"   'フレーム数
-                                        AddNewLVItem(FrameCount_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(FrameCount_STR, Value, "Video")
                                     Case "Frame rate mode"  'フレームレートモード
-                                        AddNewLVItem(Frame_rate_mode_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Frame_rate_mode_STR, Value, "Video")
                                     Case "Frame rate"   'フレームレート
-                                        AddNewLVItem(Frame_rate_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Frame_rate_STR, Value, "Video")
                                         ' Only the Video section fills Sauce_Frame_rate. A "Frame
                                         ' rate" under General or Audio is shown but not kept.
-                                        Sauce_Frame_rate = bbb
+                                        Sauce_Frame_rate = Value
                                     Case "Minimum frame rate"   '最小フレームレート
-                                        AddNewLVItem(Minimum_frame_rate_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Minimum_frame_rate_STR, Value, "Video")
                                     Case "Maximum frame rate"   '最大フレームレート
-                                        AddNewLVItem(Maximum_frame_rate_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Maximum_frame_rate_STR, Value, "Video")
                                     Case "Color space"  '色空間
-                                        AddNewLVItem(Color_space_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Color_space_STR, Value, "Video")
                                     Case "Chroma subsampling"   '色の選別タイプ
-                                        AddNewLVItem(Chroma_subsampling_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Chroma_subsampling_STR, Value, "Video")
                                     Case "Bit depth"    'ビットの深さ
-                                        AddNewLVItem(Bit_depth_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Bit_depth_STR, Value, "Video")
                                     Case "Scan type"    'スキャンの形式
-                                        AddNewLVItem(Scan_type_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Scan_type_STR, Value, "Video")
                                     Case "Bits/(Pixel*Frame)"   'ビット/(ピクセル*フレーム)
-                                        AddNewLVItem(Bits_Pixel_x_Frame_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Bits_Pixel_x_Frame_STR, Value, "Video")
                                     Case "Stream size"  'ストリームサイズ
-                                        AddNewLVItem(Stream_size_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Stream_size_STR, Value, "Video")
                                     Case "Title"    '題目
-                                        AddNewLVItem(Title_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Title_STR, Value, "Video")
                                     Case "Encoded date" 'エンコードした日付
-                                        AddNewLVItem(Encoded_date_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Encoded_date_STR, Value, "Video")
                                     Case "Tagged date"  'タグ付けの日付
-                                        AddNewLVItem(Tagged_date_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Tagged_date_STR, Value, "Video")
                                     Case "Color range"  'カラーレンジ
-                                        AddNewLVItem(Color_range_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Color_range_STR, Value, "Video")
                                     Case "Color primaries"  '原色
-                                        AddNewLVItem(Color_primaries_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Color_primaries_STR, Value, "Video")
                                     Case "Transfer characteristics" '伝達関数
-                                        AddNewLVItem(Transfer_characteristics_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Transfer_characteristics_STR, Value, "Video")
                                     Case "Matrix coefficients"  '行列係数
-                                        AddNewLVItem(Matrix_coefficients_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Matrix_coefficients_STR, Value, "Video")
                                     Case "Codec configuration box"  'コーデック設定ボックス
-                                        AddNewLVItem(Codec_configuration_box_STR, bbb, "Video") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Codec_configuration_box_STR, Value, "Video")
                                 End Select
 
                             ElseIf Outline_W = "Audio" Then
-                                Select Case aaa
+                                Select Case Key
                                     Case "Format"   'フォーマット
-                                        AddNewLVItem(Format_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Format_STR, Value, "Audio")
                                     Case "Format/Info"      'フォーマット/情報
-                                        AddNewLVItem(Format_Info_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Format_Info_STR, Value, "Audio")
                                     Case "Codec ID"     'コーデックID
-                                        AddNewLVItem(Codec_ID_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Codec_ID_STR, Value, "Audio")
                                     Case "Duration"     '持続時間
-                                        AddNewLVItem(Duration_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Duration_STR, Value, "Audio")
                                     Case "Bit rate mode"    'ビットレートモード
-                                        AddNewLVItem(Bit_rate_mode_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Bit_rate_mode_STR, Value, "Audio")
                                     Case "Bit rate"     'ビットレート
-                                        AddNewLVItem(Bit_rate_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
-                                        Sauce_Audio_Bitrate = bbb
+                                        AddNewLVItem(Bit_rate_STR, Value, "Audio")
+                                        Sauce_Audio_Bitrate = Value
                                         ' Spaces are removed here, so "1 536 kb/s" is stored as
                                         ' "1536kb/s". The unit check further down works on that
                                         ' form.
                                         Sauce_Audio_Bitrate = Sauce_Audio_Bitrate.Replace(" ", "")  'テキスト置換(文字列)
                                     Case "Channel(s)"   'チャンネル
-                                        AddNewLVItem(Channel_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
-                                        Sauce_Channel = bbb
+                                        AddNewLVItem(Channel_STR, Value, "Audio")
+                                        Sauce_Channel = Value
                                         ' Same space removal, e.g. "2 channels" becomes
                                         ' "2channels".
                                         Sauce_Channel = Sauce_Channel.Replace(" ", "")  'テキスト置換(文字列)
                                     Case "Channel layout"   'チャネルのレイアウト
-                                        AddNewLVItem(Channel_layout_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Channel_layout_STR, Value, "Audio")
                                     Case "Sampling rate"    'サンプリング周波数
-                                        AddNewLVItem(Sampling_rate_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
-                                        Sauce_Sampling_rate = bbb
+                                        AddNewLVItem(Sampling_rate_STR, Value, "Audio")
+                                        Sauce_Sampling_rate = Value
                                         ' Stored without spaces, e.g. "48.0 kHz" becomes
                                         ' "48.0kHz". This value is kept as text and is not loaded
                                         ' into a control here.
                                         Sauce_Sampling_rate = Sauce_Sampling_rate.Replace(" ", "")  'テキスト置換(文字列)
                                     Case "Frame rate"   'フレームレート
-                                        AddNewLVItem(Frame_rate_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Frame_rate_STR, Value, "Audio")
                                     Case "Compression mode" '圧縮モード
-                                        AddNewLVItem(Compression_mode_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Compression_mode_STR, Value, "Audio")
                                     Case "Stream size"  'ストリームサイズ
-                                        AddNewLVItem(Stream_size_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Stream_size_STR, Value, "Audio")
                                     Case "Source stream size"   'ソースストリームサイズ
-                                        AddNewLVItem(Source_stream_size_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Source_stream_size_STR, Value, "Audio")
                                     Case "Title"    '題目
-                                        AddNewLVItem(Title_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Title_STR, Value, "Audio")
                                     Case "Encoded date" 'エンコードした日付
-                                        AddNewLVItem(Encoded_date_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Encoded_date_STR, Value, "Audio")
                                     Case "Tagged date"  'タグ付けの日付
-                                        AddNewLVItem(Tagged_date_STR, bbb, "Audio") '局所呼び出し+++Outline/General-Video/Audio-----------(2023.03.16)-----+++'
+                                        AddNewLVItem(Tagged_date_STR, Value, "Audio")
                                 End Select
 
                             End If
@@ -787,116 +779,113 @@ Partial Public Class Form1
                         End If
                     Next
 
-                    '▲-----Outline/General-Video/Audio-----------(2023.03.16)-----▲------------------------------
-
-                    Dim lines2 As String()
+                    Dim Setting_Lines As String()
 
                     ' Cells(4) holds the planned video settings as lines of label and value.
                     ' Cells(5) holds quality level, letterbox and filter, Cells(6) the audio
                     ' settings, and Cells(7) the source path.
-                    lines2 = DataGridView1.SelectedRows(0).Cells(4).Value.Split(vbCrLf)
+                    Setting_Lines = DataGridView1.SelectedRows(0).Cells(4).Value.Split(vbCrLf)
 
-                    For Each path_W As String In lines2
+                    For Each Setting_Line As String In Setting_Lines
                         ' Removes any CR or LF the split left on a piece, so neither the label
                         ' test nor the value is thrown off by a line-break character.
-                        path_W = path_W.Replace(vbCr, "").Replace(vbLf, "")   ' CrLf文字、Cr文字、Lf文字を削除(文字列)
+                        Setting_Line = Setting_Line.Replace(vbCr, "").Replace(vbLf, "")   ' CrLf文字、Cr文字、Lf文字を削除(文字列)
 
                         ' The label decides which field a line fills, and the first matching test
                         ' wins. Bit_rate2_STR is also the audio bitrate label in Cells(6). The
                         ' cell being read, not the label, tells the two apart. If a label appears
                         ' on several lines, the last one is kept.
-                        If path_W.IndexOf(Bit_rate2_STR) <> (-1) Then   'ビットレート
+                        If Setting_Line.IndexOf(Bit_rate2_STR) <> (-1) Then   'ビットレート
 
-                            Out_Video_Bitrate = path_W.Replace(Bit_rate2_STR, "")
-                        ElseIf path_W.IndexOf(Frame_rate_STR2) <> (-1) Then 'フレームレート
+                            Out_Video_Bitrate = Setting_Line.Replace(Bit_rate2_STR, "")
+                        ElseIf Setting_Line.IndexOf(Frame_rate_STR2) <> (-1) Then 'フレームレート
 
-                            Out_Frame_rate = path_W.Replace(Frame_rate_STR2, "")
-                        ElseIf path_W.IndexOf(Resolution2_STR) <> (-1) Then ' 解像度 ( tt )
+                            Out_Frame_rate = Setting_Line.Replace(Frame_rate_STR2, "")
+                        ElseIf Setting_Line.IndexOf(Resolution2_STR) <> (-1) Then ' 解像度 ( tt )
 
-                            Out_Resolution = path_W.Replace(Resolution2_STR, "")
-                        ElseIf path_W.IndexOf(Display_aspect_ratio_STR2) <> (-1) Then '表示のアスペクト比
+                            Out_Resolution = Setting_Line.Replace(Resolution2_STR, "")
+                        ElseIf Setting_Line.IndexOf(Display_aspect_ratio_STR2) <> (-1) Then '表示のアスペクト比
 
-                            Out_Aspect_rate = path_W.Replace(Display_aspect_ratio_STR2, "")
+                            Out_Aspect_rate = Setting_Line.Replace(Display_aspect_ratio_STR2, "")
                         End If
                     Next
 
-                    lines2 = DataGridView1.SelectedRows(0).Cells(5).Value.Split(vbCrLf)
+                    Setting_Lines = DataGridView1.SelectedRows(0).Cells(5).Value.Split(vbCrLf)
 
-                    For Each path_W As String In lines2
-                        path_W = path_W.Replace(vbCr, "").Replace(vbLf, "")   ' CrLf文字、Cr文字、Lf文字を削除(文字列)
+                    For Each Setting_Line As String In Setting_Lines
+                        Setting_Line = Setting_Line.Replace(vbCr, "").Replace(vbLf, "")   ' CrLf文字、Cr文字、Lf文字を削除(文字列)
 
-                        If path_W.IndexOf(Letter_box_STR) <> (-1) Then   'レターボックス
+                        If Setting_Line.IndexOf(Letter_box_STR) <> (-1) Then   'レターボックス
 
                             ' Only an exact match with Valid_STR checks the box; any other value
                             ' unchecks it. If Cells(5) has no letterbox line, CheckBox6 keeps its
                             ' previous state.
-                            If path_W.Replace(Letter_box_STR, "") = Valid_STR Then
+                            If Setting_Line.Replace(Letter_box_STR, "") = Valid_STR Then
                                 '有効です。
                                 CheckBox6.Checked = True
                             Else
                                 '無効です。
                                 CheckBox6.Checked = False
                             End If
-                        ElseIf path_W.IndexOf(Magnification_Filter_STR) <> (-1) Then ' 倍率フィルタ
+                        ElseIf Setting_Line.IndexOf(Magnification_Filter_STR) <> (-1) Then ' 倍率フィルタ
 
                             ' The value is matched against the radio buttons' own captions, so the
                             ' grid text must use the same captions. When none matches, or there is
                             ' no filter line, the selection from the previous file stays.
-                            If path_W.Replace(Magnification_Filter_STR, "") = RadioButton3.Text Then
+                            If Setting_Line.Replace(Magnification_Filter_STR, "") = RadioButton3.Text Then
                                 '[1]
                                 RadioButton3.Checked = True
-                            ElseIf path_W.Replace(Magnification_Filter_STR, "") = RadioButton4.Text Then
+                            ElseIf Setting_Line.Replace(Magnification_Filter_STR, "") = RadioButton4.Text Then
                                 '[2]
                                 RadioButton4.Checked = True
-                            ElseIf path_W.Replace(Magnification_Filter_STR, "") = RadioButton5.Text Then
+                            ElseIf Setting_Line.Replace(Magnification_Filter_STR, "") = RadioButton5.Text Then
                                 '[3]
                                 RadioButton5.Checked = True
-                            ElseIf path_W.Replace(Magnification_Filter_STR, "") = RadioButton6.Text Then
+                            ElseIf Setting_Line.Replace(Magnification_Filter_STR, "") = RadioButton6.Text Then
                                 '[4]
                                 RadioButton6.Checked = True
-                            ElseIf path_W.Replace(Magnification_Filter_STR, "") = RadioButton7.Text Then
+                            ElseIf Setting_Line.Replace(Magnification_Filter_STR, "") = RadioButton7.Text Then
                                 '[5]
                                 RadioButton7.Checked = True
                             End If
-                        ElseIf path_W.IndexOf(Quality_Level_STR) <> (-1) Then ' 品質レベル
+                        ElseIf Setting_Line.IndexOf(Quality_Level_STR) <> (-1) Then ' 品質レベル
 
                             ' Kept as text: Output_settings sets CheckBox3 from it, after this
                             ' loop and the audio one have read the row.
-                            Out_Quality = path_W.Replace(Quality_Level_STR, "")
+                            Out_Quality = Setting_Line.Replace(Quality_Level_STR, "")
                         End If
                     Next
 
-                    lines2 = DataGridView1.SelectedRows(0).Cells(6).Value.Split(vbCrLf)
+                    Setting_Lines = DataGridView1.SelectedRows(0).Cells(6).Value.Split(vbCrLf)
 
-                    For Each path_W As String In lines2
-                        path_W = path_W.Replace(vbCr, "").Replace(vbLf, "")   ' CrLf文字、Cr文字、Lf文字を削除(文字列)
+                    For Each Setting_Line As String In Setting_Lines
+                        Setting_Line = Setting_Line.Replace(vbCr, "").Replace(vbLf, "")   ' CrLf文字、Cr文字、Lf文字を削除(文字列)
 
-                        If path_W.IndexOf(Sampling_rate2_STR) <> (-1) Then   'サンプリング周波数
+                        If Setting_Line.IndexOf(Sampling_rate2_STR) <> (-1) Then   'サンプリング周波数
 
-                            Out_Sampling_rate = path_W.Replace(Sampling_rate2_STR, "")
-                        ElseIf path_W.IndexOf(Bit_rate2_STR) <> (-1) Then 'ビットレート
+                            Out_Sampling_rate = Setting_Line.Replace(Sampling_rate2_STR, "")
+                        ElseIf Setting_Line.IndexOf(Bit_rate2_STR) <> (-1) Then 'ビットレート
 
-                            Out_Audio_Bitrate = path_W.Replace(Bit_rate2_STR, "")
-                        ElseIf path_W.IndexOf(Channel2_STR) <> (-1) Then 'チャンネル
+                            Out_Audio_Bitrate = Setting_Line.Replace(Bit_rate2_STR, "")
+                        ElseIf Setting_Line.IndexOf(Channel2_STR) <> (-1) Then 'チャンネル
 
-                            Out_Channel = path_W.Replace(Channel2_STR, "")
+                            Out_Channel = Setting_Line.Replace(Channel2_STR, "")
                         End If
                     Next
-                    'ListView1/Tex-----------(2025.04.21)-----▲------------------------------
 
-                    Out_Video_Bitrate = Out_Video_Bitrate.Replace(ORG_STR, "")   '< Original >」…を削除(2022.04.24)
+                    Out_Video_Bitrate = Out_Video_Bitrate.Replace(ORG_STR, "")
                     ' ORG_STR is removed from each output value, including the video bitrate just
                     ' above. A value that held only the marker becomes empty and takes the source
                     ' value below. With the default texts, "Frame rate : < Original >" gives "<
                     ' Original >", then "", then Sauce_Frame_rate.
-                    Out_Frame_rate = Out_Frame_rate.Replace(ORG_STR, "")   '< Original >」…を削除(2022.04.24)
-                    Out_Resolution = Out_Resolution.Replace(ORG_STR, "")   '< Original >」…を削除(2022.04.24)
-                    Out_Aspect_rate = Out_Aspect_rate.Replace(ORG_STR, "")   '< Original >」…を削除(2022.04.24)
+                    Out_Frame_rate = Out_Frame_rate.Replace(ORG_STR, "")
+                    Out_Resolution = Out_Resolution.Replace(ORG_STR, "")
+                    Out_Aspect_rate = Out_Aspect_rate.Replace(ORG_STR, "")
                     ' The output aspect ratio also loses its spaces, which matches the form of
                     ' Sauce_Aspect_rate.
                     Out_Aspect_rate = Out_Aspect_rate.Replace(" ", "")  'テキスト置換(文字列)
-                    Out_Sampling_rate = Out_Sampling_rate.Replace(ORG_STR, "")   '< Original >」…を削除(2022.04.24)
-                    Out_Audio_Bitrate = Out_Audio_Bitrate.Replace(ORG_STR, "")   '< Original >」…を削除(2022.04.24)
+                    Out_Sampling_rate = Out_Sampling_rate.Replace(ORG_STR, "")
+                    Out_Audio_Bitrate = Out_Audio_Bitrate.Replace(ORG_STR, "")
 
                     ' These fallbacks must run after the marker removal and before the numeric
                     ' parsing. The parsing then sees a source value wherever the planned one is
@@ -910,8 +899,8 @@ Partial Public Class Form1
                     If Out_Sampling_rate = "" Then Out_Sampling_rate = Sauce_Sampling_rate
                     If Out_Audio_Bitrate = "" Then Out_Audio_Bitrate = Sauce_Audio_Bitrate
 
-                    Dim aaa_W As Double
-                    aaa_W = 0
+                    Dim Sauce_Video_Bitrate_D As Double
+                    Sauce_Video_Bitrate_D = 0
 
                     ' For a String, "= Nothing" is the same test as "= """, so this block runs
                     ' only when the source bitrate is non-empty. A plain number is used as is.
@@ -923,7 +912,7 @@ Partial Public Class Form1
                         ' Double.TryParse follows the current culture, so a decimal separator in
                         ' the analyzer text parses only where that culture uses the same one. On
                         ' failure the target is set to 0.
-                        If Double.TryParse(Sauce_Video_Bitrate, aaa_W) Then
+                        If Double.TryParse(Sauce_Video_Bitrate, Sauce_Video_Bitrate_D) Then
                             '文字列が数字を表しており、doubleの範囲内の場合
 
                         Else
@@ -935,14 +924,14 @@ Partial Public Class Form1
                             If Sauce_Video_Bitrate.IndexOf("kb/s") > -1 Then
                                 Sauce_Video_Bitrate = Sauce_Video_Bitrate.Replace("kb/s", "")
 
-                                If Double.TryParse(Sauce_Video_Bitrate, aaa_W) Then
+                                If Double.TryParse(Sauce_Video_Bitrate, Sauce_Video_Bitrate_D) Then
                                 Else
                                 End If
                             ElseIf Sauce_Video_Bitrate.IndexOf("Mb/s") > -1 Then
                                 Sauce_Video_Bitrate = Sauce_Video_Bitrate.Replace("Mb/s", "")
 
-                                If Double.TryParse(Sauce_Video_Bitrate, aaa_W) Then
-                                    aaa_W = aaa_W * 1000
+                                If Double.TryParse(Sauce_Video_Bitrate, Sauce_Video_Bitrate_D) Then
+                                    Sauce_Video_Bitrate_D = Sauce_Video_Bitrate_D * 1000
                                 Else
                                 End If
                             End If
@@ -952,16 +941,16 @@ Partial Public Class Form1
                         ' every parsed value is clamped first. Here the clamped source value is
                         ' kept only as text in Sauce_Video_Bitrate. The control is loaded from the
                         ' output value below.
-                        If aaa_W > CDbl(NumericUpDown3.Maximum) Then
-                            aaa_W = CDbl(NumericUpDown3.Maximum)
-                        ElseIf aaa_W < CDbl(NumericUpDown3.Minimum) Then
-                            aaa_W = CDbl(NumericUpDown3.Minimum)
+                        If Sauce_Video_Bitrate_D > CDbl(NumericUpDown3.Maximum) Then
+                            Sauce_Video_Bitrate_D = CDbl(NumericUpDown3.Maximum)
+                        ElseIf Sauce_Video_Bitrate_D < CDbl(NumericUpDown3.Minimum) Then
+                            Sauce_Video_Bitrate_D = CDbl(NumericUpDown3.Minimum)
                         End If
 
                         ' Math.Round rounds halves to the even neighbour, so 12.5 becomes 12 and
                         ' 13.5 becomes 14.
-                        aaa_W = Math.Round(aaa_W)
-                        Sauce_Video_Bitrate = aaa_W.ToString("0")
+                        Sauce_Video_Bitrate_D = Math.Round(Sauce_Video_Bitrate_D)
+                        Sauce_Video_Bitrate = Sauce_Video_Bitrate_D.ToString("0")
                     End If
 
                     Dim Out_Video_Bitrate_D As Double
@@ -1005,10 +994,10 @@ Partial Public Class Form1
                         NumericUpDown3.Value = CDec(Out_Video_Bitrate_D)
                     End If
 
-                    Dim aaa_W2 As Double
-                    aaa_W2 = 0
+                    Dim Sauce_Audio_Bitrate_D As Double
+                    Sauce_Audio_Bitrate_D = 0
                     If Not Sauce_Audio_Bitrate = Nothing Or Not Sauce_Audio_Bitrate = "" Then
-                        If Double.TryParse(Sauce_Audio_Bitrate, aaa_W2) Then
+                        If Double.TryParse(Sauce_Audio_Bitrate, Sauce_Audio_Bitrate_D) Then
                             '文字列が数字を表しており、doubleの範囲内の場合
 
                         Else
@@ -1020,32 +1009,32 @@ Partial Public Class Form1
                             If Sauce_Audio_Bitrate.IndexOf("kb/s") > -1 Then
                                 Sauce_Audio_Bitrate = Sauce_Audio_Bitrate.Replace("kb/s", "")
 
-                                If Double.TryParse(Sauce_Audio_Bitrate, aaa_W2) Then
+                                If Double.TryParse(Sauce_Audio_Bitrate, Sauce_Audio_Bitrate_D) Then
                                 Else
                                 End If
                             ElseIf Sauce_Audio_Bitrate.IndexOf("Mb/s") > -1 Then
                                 Sauce_Audio_Bitrate = Sauce_Audio_Bitrate.Replace("Mb/s", "")
 
-                                If Double.TryParse(Sauce_Audio_Bitrate, aaa_W2) Then
-                                    aaa_W2 = aaa_W2 * 1000
+                                If Double.TryParse(Sauce_Audio_Bitrate, Sauce_Audio_Bitrate_D) Then
+                                    Sauce_Audio_Bitrate_D = Sauce_Audio_Bitrate_D * 1000
                                 Else
                                 End If
                             End If
                         End If
 
-                        If aaa_W2 > CDbl(NumericUpDown4.Maximum) Then
-                            aaa_W2 = CDbl(NumericUpDown4.Maximum)
-                        ElseIf aaa_W2 < CDbl(NumericUpDown4.Minimum) Then
-                            aaa_W2 = CDbl(NumericUpDown4.Minimum)
+                        If Sauce_Audio_Bitrate_D > CDbl(NumericUpDown4.Maximum) Then
+                            Sauce_Audio_Bitrate_D = CDbl(NumericUpDown4.Maximum)
+                        ElseIf Sauce_Audio_Bitrate_D < CDbl(NumericUpDown4.Minimum) Then
+                            Sauce_Audio_Bitrate_D = CDbl(NumericUpDown4.Minimum)
                         End If
 
-                        aaa_W2 = Math.Round(aaa_W2)
-                        Sauce_Audio_Bitrate = aaa_W2.ToString("0")
+                        Sauce_Audio_Bitrate_D = Math.Round(Sauce_Audio_Bitrate_D)
+                        Sauce_Audio_Bitrate = Sauce_Audio_Bitrate_D.ToString("0")
                         ' A new Value selects the source entry in ComboBox11, whose handler sets
                         ' Out_Audio_Bitrate to that entry, so the row's value is put back for the
                         ' block below.
                         Dim Out_Audio_Bitrate_Row As String = Out_Audio_Bitrate
-                        NumericUpDown4.Value = CDec(aaa_W2)
+                        NumericUpDown4.Value = CDec(Sauce_Audio_Bitrate_D)
                         Out_Audio_Bitrate = Out_Audio_Bitrate_Row
                     End If
 
@@ -1091,8 +1080,8 @@ Partial Public Class Form1
                         NumericUpDown4.Value = CDec(Out_Audio_Bitrate_D)
                     End If
 
-                    Dim aaa_W3 As Double
-                    aaa_W3 = 0
+                    Dim Sauce_Frame_rate_D As Double
+                    Sauce_Frame_rate_D = 0
                     If Not Sauce_Frame_rate = Nothing Or Not Sauce_Frame_rate = "" Then
                         ' A frame rate that carries more than a number, such as "29.970
                         ' (30000/1001) FPS", is cut at the first space and parsed from "29.970".
@@ -1100,24 +1089,24 @@ Partial Public Class Form1
                         ' fails to parse and has no space after its first character stays 0 and is
                         ' clamped to NumericUpDown2.Minimum. The source value is kept only as
                         ' text.
-                        If Double.TryParse(Sauce_Frame_rate, aaa_W3) Then
+                        If Double.TryParse(Sauce_Frame_rate, Sauce_Frame_rate_D) Then
                         ElseIf Sauce_Frame_rate.IndexOf(" "c) > 0 And Sauce_Frame_rate.IndexOf(" "c) < Sauce_Frame_rate.Length Then
-                            Dim aaaa As String() = Sauce_Frame_rate.Split(" "c)
-                            Sauce_Frame_rate = aaaa(0)
+                            Dim Frame_rate_Parts As String() = Sauce_Frame_rate.Split(" "c)
+                            Sauce_Frame_rate = Frame_rate_Parts(0)
 
-                            If Double.TryParse(Sauce_Frame_rate, aaa_W3) Then
+                            If Double.TryParse(Sauce_Frame_rate, Sauce_Frame_rate_D) Then
                             Else
                             End If
                         Else
                         End If
-                        If aaa_W3 > CDbl(NumericUpDown2.Maximum) Then
-                            aaa_W3 = CDbl(NumericUpDown2.Maximum)
-                        ElseIf aaa_W3 < CDbl(NumericUpDown2.Minimum) Then
-                            aaa_W3 = CDbl(NumericUpDown2.Minimum)
+                        If Sauce_Frame_rate_D > CDbl(NumericUpDown2.Maximum) Then
+                            Sauce_Frame_rate_D = CDbl(NumericUpDown2.Maximum)
+                        ElseIf Sauce_Frame_rate_D < CDbl(NumericUpDown2.Minimum) Then
+                            Sauce_Frame_rate_D = CDbl(NumericUpDown2.Minimum)
                         End If
 
-                        aaa_W3 = Math.Round(aaa_W3)
-                        Sauce_Frame_rate = aaa_W3.ToString("0")
+                        Sauce_Frame_rate_D = Math.Round(Sauce_Frame_rate_D)
+                        Sauce_Frame_rate = Sauce_Frame_rate_D.ToString("0")
                     End If
 
                     Dim Out_Frame_rate_D As Double
@@ -1127,8 +1116,8 @@ Partial Public Class Form1
                         ' to NumericUpDown2.
                         If Double.TryParse(Out_Frame_rate, Out_Frame_rate_D) Then
                         ElseIf Out_Frame_rate.IndexOf(" "c) > 0 And Out_Frame_rate.IndexOf(" "c) < Out_Frame_rate.Length Then
-                            Dim aaaa As String() = Out_Frame_rate.Split(" "c)
-                            Out_Frame_rate = aaaa(0)
+                            Dim Frame_rate_Parts As String() = Out_Frame_rate.Split(" "c)
+                            Out_Frame_rate = Frame_rate_Parts(0)
 
                             If Double.TryParse(Out_Frame_rate, Out_Frame_rate_D) Then
                             Else
@@ -1147,20 +1136,20 @@ Partial Public Class Form1
                     End If
 
                     If Sauce_Sampling_rate.IndexOf(" "c) > 0 And Sauce_Sampling_rate.IndexOf(" "c) < Sauce_Sampling_rate.Length Then
-                        Dim aaa As String() = Sauce_Sampling_rate.Split(" "c)
-                        Dim aaa_W5 As Double
-                        aaa_W5 = 0
-                        If Double.TryParse(aaa(0), aaa_W5) Then
-                            aaa_W5 = aaa_W5 * 1000
+                        Dim Sampling_rate_Parts As String() = Sauce_Sampling_rate.Split(" "c)
+                        Dim Sampling_rate_D As Double
+                        Sampling_rate_D = 0
+                        If Double.TryParse(Sampling_rate_Parts(0), Sampling_rate_D) Then
+                            Sampling_rate_D = Sampling_rate_D * 1000
                         End If
                     End If
 
                     If Out_Sampling_rate.IndexOf(" "c) > 0 And Out_Sampling_rate.IndexOf(" "c) < Out_Sampling_rate.Length Then
-                        Dim aaa As String() = Out_Sampling_rate.Split(" "c)
-                        Dim aaa_W5 As Double
-                        aaa_W5 = 0
-                        If Double.TryParse(aaa(0), aaa_W5) Then
-                            aaa_W5 = aaa_W5 * 1000
+                        Dim Sampling_rate_Parts As String() = Out_Sampling_rate.Split(" "c)
+                        Dim Sampling_rate_D As Double
+                        Sampling_rate_D = 0
+                        If Double.TryParse(Sampling_rate_Parts(0), Sampling_rate_D) Then
+                            Sampling_rate_D = Sampling_rate_D * 1000
                         End If
                     End If
 
@@ -1169,7 +1158,7 @@ Partial Public Class Form1
 
                     Output_settings_change()
 
-                    ToolStripStatusLabel2.Text = Selected_files_STR & RemoteSourceFile
+                    ToolStripStatusLabel2.Text = Selected_files_STR & Selected_File
 
                     ListView1.Visible = True
                     Cursor = Cursors.Default
