@@ -173,19 +173,19 @@ Partial Public Class Form1
         Dim Stemp2 As String
         Dim Stemp3 As String
 
-        Dim Str_Letterbox_el1 As String
-        Dim Str_Letterbox_el2 As String
+        Dim Str_Quality_Level As String
+        Dim Str_Video_Bitrate As String
 
         If CheckBox1.Checked = True Then
-            Str_Minterpolate = Str_Msg171
-        Else
-            Str_Minterpolate = Str_Msg172
-        End If
-
-        If CheckBox2.Checked = True Then
             Str_Deinterlace = Str_Msg171
         Else
             Str_Deinterlace = Str_Msg172
+        End If
+
+        If CheckBox2.Checked = True Then
+            Str_Minterpolate = Str_Msg171
+        Else
+            Str_Minterpolate = Str_Msg172
         End If
 
         If CheckBox6.Checked = True Then
@@ -224,23 +224,23 @@ Partial Public Class Form1
         ' "invalid" text, and Get_Output_settings relies on that marker to choose between -crf/-q
         ' and -b:v.
         If CheckBox3.Checked = True Then
-            Str_Letterbox_el1 = Str_Msg165 & TrackBar3.Value
-            Str_Letterbox_el2 = Str_Msg156 & Str_Msg172
+            Str_Quality_Level = Str_Msg165 & TrackBar3.Value
+            Str_Video_Bitrate = Str_Msg156 & Str_Msg172
         Else
-            Str_Letterbox_el1 = Str_Msg165 & Str_Msg172
-            Str_Letterbox_el2 = Str_Msg156 & ComboBox10.Text
+            Str_Quality_Level = Str_Msg165 & Str_Msg172
+            Str_Video_Bitrate = Str_Msg156 & ComboBox10.Text
         End If
         '-------------------------------------------------------------------------------------------
         Stemp1 = Str_Msg163 & ComboBox4.Text
         Stemp1 = Stemp1 & vbCrLf & Str_Msg164 & ComboBox8.Text
         Stemp1 = Stemp1 & vbCrLf & Str_Msg166 & ComboBox6.Text
-        Stemp1 = Stemp1 & vbCrLf & Str_Letterbox_el2
+        Stemp1 = Stemp1 & vbCrLf & Str_Video_Bitrate
         Stemp1 = Stemp1 & vbCrLf & Str_Msg153 & ComboBox7.Text
         Stemp1 = Stemp1 & vbCrLf & Str_Msg158 & ComboBox3.Text
 
-        Stemp2 = Str_Letterbox_el1
-        Stemp2 = Stemp2 & vbCrLf & Str_Msg169 & Str_Deinterlace
-        Stemp2 = Stemp2 & vbCrLf & Str_Msg170 & Str_Minterpolate
+        Stemp2 = Str_Quality_Level
+        Stemp2 = Stemp2 & vbCrLf & Str_Msg169 & Str_Minterpolate
+        Stemp2 = Stemp2 & vbCrLf & Str_Msg170 & Str_Deinterlace
         Stemp2 = Stemp2 & vbCrLf & Str_Msg191 & Str_Letter_box
         Stemp2 = Stemp2 & vbCrLf & Str_Msg192 & Str_Magnification_filter_name
         Stemp2 = Stemp2 & vbCrLf & Str_Msg196 & Str_Rotate
@@ -440,7 +440,7 @@ Partial Public Class Form1
         Dim DeInter_Temp_Str As String = ""
         Dim LB_Check_Temp_Str As String = ""
         Dim MF_Temp_Str As String = ""
-        Dim LB_El1_Temp_Str As String = ""
+        Dim Quality_Temp_Str As String = ""
         Dim Rotate_Temp_Str As String = ""
         Dim Ex_Temp_Str As String = ""
         Dim Selements() As String
@@ -472,7 +472,7 @@ Partial Public Class Form1
         For Each El As String In Selements
             El = El.Replace(vbCr, "").Replace(vbLf, "")
             If El.IndexOf(Str_Msg165) <> -1 Then
-                LB_El1_Temp_Str = El.Replace(Str_Msg165, "")
+                Quality_Temp_Str = El.Replace(Str_Msg165, "")
             ElseIf El.IndexOf(Str_Msg169) <> -1 Then
                 MI_Temp_Str = El.Replace(Str_Msg169, "")
             ElseIf El.IndexOf(Str_Msg170) <> -1 Then
@@ -511,26 +511,26 @@ Partial Public Class Form1
 
         ' A quality line without the "invalid" marker means quality mode, so the bit rate flag is
         ' cleared. Otherwise the bit rate is used, unless it is the original marker.
-        Index = LB_El1_Temp_Str.IndexOf(Str_Msg172)
+        Index = Quality_Temp_Str.IndexOf(Str_Msg172)
         If Index = -1 Then
             ' The quality flag depends on the codec name: -crf for AV1, H.264, H.265, H.266 and
             ' VP9, -qscale:v for Xvid, and -q:v for any other name. The names must match the combo
             ' text exactly.
             Select Case Video_codec_name
                 Case "AV1 (AOMedia Video 1)"
-                    Quality = "-crf " & LB_El1_Temp_Str.Replace(Str_Msg165, "") '  -crf XX
+                    Quality = "-crf " & Quality_Temp_Str.Replace(Str_Msg165, "") '  -crf XX
                 Case "H.264 (MPEG-4 AVC)"
-                    Quality = "-crf " & LB_El1_Temp_Str.Replace(Str_Msg165, "") '  -crf XX
+                    Quality = "-crf " & Quality_Temp_Str.Replace(Str_Msg165, "") '  -crf XX
                 Case "H.265 (MPEG-H HEVC)"
-                    Quality = "-crf " & LB_El1_Temp_Str.Replace(Str_Msg165, "") '  -crf XX
+                    Quality = "-crf " & Quality_Temp_Str.Replace(Str_Msg165, "") '  -crf XX
                 Case "H.266 VVC (Versatile Video Coding)"
-                    Quality = "-crf " & LB_El1_Temp_Str.Replace(Str_Msg165, "") '  -crf XX
+                    Quality = "-crf " & Quality_Temp_Str.Replace(Str_Msg165, "") '  -crf XX
                 Case "VP9"
-                    Quality = "-crf " & LB_El1_Temp_Str.Replace(Str_Msg165, "") '  -crf XX
+                    Quality = "-crf " & Quality_Temp_Str.Replace(Str_Msg165, "") '  -crf XX
                 Case "Xvid"
-                    Quality = "-qscale:v " & LB_El1_Temp_Str.Replace(Str_Msg165, "") '  -qscale:v XX
+                    Quality = "-qscale:v " & Quality_Temp_Str.Replace(Str_Msg165, "") '  -qscale:v XX
                 Case Else
-                    Quality = "-q:v " & LB_El1_Temp_Str.Replace(Str_Msg165, "") '  -q:v XX
+                    Quality = "-q:v " & Quality_Temp_Str.Replace(Str_Msg165, "") '  -q:v XX
             End Select
             Video_Bit_rate = ""
         Else
@@ -548,7 +548,7 @@ Partial Public Class Form1
         If DeInter_Temp_Str = Str_Msg171 Then
             ' yadif mode 0 outputs one frame per input frame, and parity -1 detects field order
             ' automatically.
-            Deinterlace = "-vf " & Chr(34) & "yadif=0:-1" & Chr(34)  '-vf "yadif=0:-1"
+            Deinterlace = "-vf " & Quote & "yadif=0:-1" & Quote  '-vf "yadif=0:-1"
         Else
             Deinterlace = ""
         End If
