@@ -39,119 +39,119 @@ Partial Public Class Form1
     Private Sub Convert_video()
 
         Dim Msg As Integer
-        Dim Msg12 As String
+        Dim Msg15 As String
         ' Message and Msg_String are indexed in parallel. A key missing from Message gives -1,
         ' and the English text is used.
         Msg = Array.IndexOf(Message, "Msg15")
         If Msg <> -1 Then
-            Msg12 = Msg_String(Msg)
+            Msg15 = Msg_String(Msg)
         Else
-            Msg12 = "File not found."
+            Msg15 = "File not found."
         End If
-        Dim Msg13 As String
+        Dim Msg17 As String
         Msg = Array.IndexOf(Message, "Msg17")
         If Msg <> -1 Then
-            Msg13 = Msg_String(Msg)
+            Msg17 = Msg_String(Msg)
         Else
-            Msg13 = "Error"
+            Msg17 = "Error"
         End If
-        Dim Msg29 As String
+        Dim Msg68 As String
         Msg = Array.IndexOf(Message, "Msg68")
         If Msg <> -1 Then
-            Msg29 = Msg_String(Msg)
+            Msg68 = Msg_String(Msg)
         Else
-            Msg29 = "File : "
+            Msg68 = "File : "
         End If
-        Dim Msg30 As String
+        Dim Msg70 As String
         Msg = Array.IndexOf(Message, "Msg70")
         If Msg <> -1 Then
-            Msg30 = Msg_String(Msg)
+            Msg70 = Msg_String(Msg)
         Else
-            Msg30 = "Retrieving media information ..."
+            Msg70 = "Retrieving media information ..."
         End If
-        Dim Msg32 As String
+        Dim Msg72 As String
         Msg = Array.IndexOf(Message, "Msg72")
         If Msg <> -1 Then
-            Msg32 = Msg_String(Msg)
+            Msg72 = Msg_String(Msg)
         Else
-            Msg32 = "Encoding ..."
+            Msg72 = "Encoding ..."
         End If
-        Dim Msg33 As String
+        Dim Msg73 As String
         Msg = Array.IndexOf(Message, "Msg73")
         If Msg <> -1 Then
-            Msg33 = Msg_String(Msg)
+            Msg73 = Msg_String(Msg)
         Else
-            Msg33 = "Flame : "
+            Msg73 = "Flame : "
         End If
-        Dim Msg34 As String
+        Dim Msg74 As String
         Msg = Array.IndexOf(Message, "Msg74")
         If Msg <> -1 Then
-            Msg34 = Msg_String(Msg)
+            Msg74 = Msg_String(Msg)
         Else
-            Msg34 = "Outputting ..."
+            Msg74 = "Outputting ..."
         End If
-        Dim Msg35 As String
+        Dim Msg75 As String
         Msg = Array.IndexOf(Message, "Msg75")
         If Msg <> -1 Then
-            Msg35 = Msg_String(Msg)
+            Msg75 = Msg_String(Msg)
         Else
-            Msg35 = "lapsed time : "
+            Msg75 = "lapsed time : "
         End If
-        Dim Msg60 As String
+        Dim Msg143 As String
         Msg = Array.IndexOf(Message, "Msg143")
         If Msg <> -1 Then
-            Msg60 = Msg_String(Msg)
+            Msg143 = Msg_String(Msg)
         Else
-            Msg60 = "Number of conversion targets : "
+            Msg143 = "Number of conversion targets : "
         End If
-        Dim Msg61 As String
+        Dim Msg148 As String
         Msg = Array.IndexOf(Message, "Msg148")
         If Msg <> -1 Then
-            Msg61 = Msg_String(Msg)
+            Msg148 = Msg_String(Msg)
         Else
-            Msg61 = "could not be converted."
+            Msg148 = "could not be converted."
         End If
-        Dim Msg62 As String
+        Dim Msg149 As String
         Msg = Array.IndexOf(Message, "Msg149")
         If Msg <> -1 Then
-            Msg62 = Msg_String(Msg)
+            Msg149 = Msg_String(Msg)
         Else
-            Msg62 = "File Name : "
+            Msg149 = "File Name : "
         End If
-        Dim Msg77 As String
+        Dim Msg186 As String
         Msg = Array.IndexOf(Message, "Msg186")
         If Msg <> -1 Then
-            Msg77 = Msg_String(Msg)
+            Msg186 = Msg_String(Msg)
         Else
-            Msg77 = "Conversion in progress..."
+            Msg186 = "Conversion in progress..."
         End If
-        Dim Msg78 As String
+        Dim Msg187 As String
         Msg = Array.IndexOf(Message, "Msg187")
         If Msg <> -1 Then
-            Msg78 = Msg_String(Msg)
+            Msg187 = Msg_String(Msg)
         Else
-            Msg78 = "Writing..."
+            Msg187 = "Writing..."
         End If
-        Dim Msg79 As String
+        Dim Msg188 As String
         Msg = Array.IndexOf(Message, "Msg188")
         If Msg <> -1 Then
-            Msg79 = Msg_String(Msg)
+            Msg188 = Msg_String(Msg)
         Else
-            Msg79 = "Applying a magnification filter : "
+            Msg188 = "Applying a magnification filter : "
         End If
-        Dim Msg80 As String
+        Dim Msg189 As String
         Msg = Array.IndexOf(Message, "Msg189")
         If Msg <> -1 Then
-            Msg80 = Msg_String(Msg)
+            Msg189 = Msg_String(Msg)
         Else
-            Msg80 = "Finalizing..."
+            Msg189 = "Finalizing..."
         End If
-        Dim Msg81 As String
+        Dim Msg190 As String
         Msg = Array.IndexOf(Message, "Msg190")
         If Msg <> -1 Then
-            Msg81 = Msg_String(Msg)
+            Msg190 = Msg_String(Msg)
         Else
-            Msg81 = "Coefficient : "
+            Msg190 = "Coefficient : "
         End If
         Dim Row As DataGridViewRow
 
@@ -172,7 +172,7 @@ Partial Public Class Form1
             ' The same number is written as "No." in the log.
             Conversion_Count += 1
             Invoke(New MethodInvoker(Sub()
-            ToolStripStatusLabel1.Text = Msg60 & Conversion_Count.ToString & " / " & DataGridView1.Rows.Count.ToString
+            ToolStripStatusLabel1.Text = Msg143 & Conversion_Count.ToString & " / " & DataGridView1.Rows.Count.ToString
             End Sub))
 
             If File.Exists(InputFile) = False Then
@@ -185,11 +185,11 @@ Partial Public Class Form1
                 End If
 
                 RichTextBox1.Text = RichTextBox1.Text & vbNewLine &
-                    Msg12 & Msg62 & InputFile
+                    Msg15 & Msg149 & InputFile
                 End Sub))
             Else
                 Invoke(New MethodInvoker(Sub()
-                ToolStripStatusLabel2.Text = Msg30 & " [ " & Msg29 & InputFile & " ]"
+                ToolStripStatusLabel2.Text = Msg70 & " [ " & Msg68 & InputFile & " ]"
                 End Sub))
 
                 'Video File Information
@@ -278,8 +278,8 @@ Partial Public Class Form1
                 ' status text is built and restarted at the end of each read.
                 sw = Stopwatch.StartNew()
 
-                '動画のリサイズ,高さ
-                Dim VRs_H As Double = 0
+                '動画のリサイズ,幅
+                Dim VRs_W As Double = 0
                 Dim sYRes_W As Double = 0
                 Dim vResizeCoefficient As String = "2"
 
@@ -295,7 +295,7 @@ Partial Public Class Form1
                     Dim MKOut_Resolution As String() = Out_Resolution.Split({"("}, StringSplitOptions.None)
                     If Not (MKOut_Resolution(1).IndexOf("x") = 0) Then
                         Dim Wh_Out As String() = MKOut_Resolution(1).Split({"x"}, StringSplitOptions.None)
-                        If (Double.TryParse(Wh_Out(0), VRs_H)) Then
+                        If (Double.TryParse(Wh_Out(0), VRs_W)) Then
                         End If
                     End If
                 End If
@@ -306,18 +306,18 @@ Partial Public Class Form1
 
                 ' The magnification pass runs only when a filter other than "None" is chosen
                 ' and the target value exceeds the source width.
-                If Not (Magnification_filter_name = "None") And (VRs_H > sYRes_W) Then
+                If Not (Magnification_filter_name = "None") And (VRs_W > sYRes_W) Then
 
                     Dim MagCom As String = ""
 
                     If Magnification_filter_name = RadioButton4.Text Then
-                        If (VRs_H <> 0) And (sYRes_W <> 0) Then
+                        If (VRs_W <> 0) And (sYRes_W <> 0) Then
                             ' The factor follows the size ratio. 2560 / 640 = 4 gives 3, 3200
                             ' / 640 = 5 gives 4, and an exact 3 gives 2. If either size is 0,
                             ' the default "2" stays.
-                            If (VRs_H / sYRes_W) > 4 Then
+                            If (VRs_W / sYRes_W) > 4 Then
                                 vResizeCoefficient = "4"
-                            ElseIf (VRs_H / sYRes_W) > 3 Then
+                            ElseIf (VRs_W / sYRes_W) > 3 Then
                                 vResizeCoefficient = "3"
                             Else
                                 vResizeCoefficient = "2"
@@ -329,10 +329,10 @@ Partial Public Class Form1
                         MagCom = " -vf xbr=n=" & vResizeCoefficient & " -pix_fmt yuv420p -c:a copy"
 
                     ElseIf Magnification_filter_name = RadioButton5.Text Then
-                        If (VRs_H <> 0) And (sYRes_W <> 0) Then
-                            If (VRs_H / sYRes_W) > 4 Then
+                        If (VRs_W <> 0) And (sYRes_W <> 0) Then
+                            If (VRs_W / sYRes_W) > 4 Then
                                 vResizeCoefficient = "4"
-                            ElseIf (VRs_H / sYRes_W) > 3 Then
+                            ElseIf (VRs_W / sYRes_W) > 3 Then
                                 vResizeCoefficient = "3"
                             Else
                                 vResizeCoefficient = "2"
@@ -342,9 +342,9 @@ Partial Public Class Form1
 
                     ElseIf Magnification_filter_name = RadioButton6.Text Then
                         ' Epx
-                        If (VRs_H <> 0) And (sYRes_W <> 0) Then
+                        If (VRs_W <> 0) And (sYRes_W <> 0) Then
                             ' Epx takes only a factor of 2 or 3, so this branch stops at 3.
-                            If (VRs_H / sYRes_W) > 3 Then
+                            If (VRs_W / sYRes_W) > 3 Then
                                 vResizeCoefficient = "3"
                             Else
                                 vResizeCoefficient = "2"
@@ -437,8 +437,8 @@ Partial Public Class Form1
                                 If RichTextBox1.TextLength Then
                                     RichTextBox1.Text = RichTextBox1.Text & vbNewLine
                                 End If
-                                RichTextBox1.Text = RichTextBox1.Text & vbNewLine & Msg13 &
-                                    " [ " & InputFile & " ]" & Msg61
+                                RichTextBox1.Text = RichTextBox1.Text & vbNewLine & Msg17 &
+                                    " [ " & InputFile & " ]" & Msg148
                                 End Sub))
                                 Exit Do
                             Else
@@ -472,8 +472,8 @@ Partial Public Class Form1
                             ts.Hours, ts.Minutes, ts.Seconds,
                             ts.Milliseconds / 10)
 
-                        ToolStripStatusLabel2.Text = Msg32 & myI_Name & " / " &
-                                Msg33 & currentFrameInt & " / " & FCount
+                        ToolStripStatusLabel2.Text = Msg72 & myI_Name & " / " &
+                                Msg73 & currentFrameInt & " / " & FCount
 
                         ' Once the frame count is reached or unknown (FCount 0), the bar
                         ' switches to marquee and the raw ffmpeg line is shown in place of a
@@ -482,19 +482,19 @@ Partial Public Class Form1
                             If ToolStripProgressBar1.ProgressBar.Style <> ProgressBarStyle.Blocks Then
                                 ToolStripProgressBar1.ProgressBar.Style = ProgressBarStyle.Blocks
                             End If
-                            ToolStripStatusLabel3.Text = Msg79 & Msg81 &
+                            ToolStripStatusLabel3.Text = Msg188 & Msg190 &
                                 Space(2) & Magnification_filter_name & ": x" & vResizeCoefficient & Space(2) &
                                 Int(currentFrameInt / FCount * 100).ToString & "% " &
-                                Msg35 & elapsedTime
+                                Msg75 & elapsedTime
 
                         Else
                             If ToolStripProgressBar1.ProgressBar.Style <> ProgressBarStyle.Marquee Then
                                 ToolStripProgressBar1.ProgressBar.Style = ProgressBarStyle.Marquee
                             End If
                             'write
-                            ToolStripStatusLabel3.Text = Msg79 & Msg81 &
+                            ToolStripStatusLabel3.Text = Msg188 & Msg190 &
                                 Space(2) & Magnification_filter_name & ": x" & vResizeCoefficient & Space(2) &
-                                Msg35 & elapsedTime & strFFOUT
+                                Msg75 & elapsedTime & strFFOUT
                         End If
                         StatusStrip1.Refresh()
                         End Sub))
@@ -507,7 +507,7 @@ Partial Public Class Form1
                     Loop Until prcFFMPEG.HasExited And strFFOUT Is Nothing
 
                     Invoke(New MethodInvoker(Sub()
-                    ToolStripStatusLabel3.Text = Msg34
+                    ToolStripStatusLabel3.Text = Msg74
 
                     If ToolStripProgressBar1.ProgressBar.Style <> ProgressBarStyle.Blocks Then
                         ToolStripProgressBar1.ProgressBar.Style = ProgressBarStyle.Blocks
@@ -608,8 +608,8 @@ Partial Public Class Form1
                             If RichTextBox1.TextLength Then
                                 RichTextBox1.Text = RichTextBox1.Text & vbNewLine
                             End If
-                            RichTextBox1.Text = RichTextBox1.Text & vbNewLine & Msg13 &
-                                " [ " & InputFile & " ]" & Msg61
+                            RichTextBox1.Text = RichTextBox1.Text & vbNewLine & Msg17 &
+                                " [ " & InputFile & " ]" & Msg148
                             End Sub))
                             Exit Do
                         Else
@@ -636,15 +636,15 @@ Partial Public Class Form1
                                     ts.Hours, ts.Minutes, ts.Seconds,
                                     ts.Milliseconds / 10)
 
-                    ToolStripStatusLabel2.Text = Msg32 & myI_Name & " / " &
-                        Msg33 & currentFrameInt & " / " & FCount
+                    ToolStripStatusLabel2.Text = Msg72 & myI_Name & " / " &
+                        Msg73 & currentFrameInt & " / " & FCount
 
                     If currentFrameInt < FCount Then
                         If ToolStripProgressBar1.ProgressBar.Style <> ProgressBarStyle.Blocks Then
                             ToolStripProgressBar1.ProgressBar.Style = ProgressBarStyle.Blocks
                         End If
-                        ToolStripStatusLabel3.Text = Msg77 & myO_Name & "..." &
-                             Int(currentFrameInt / FCount * 100).ToString & "% " & Msg35 & elapsedTime
+                        ToolStripStatusLabel3.Text = Msg186 & myO_Name & "..." &
+                             Int(currentFrameInt / FCount * 100).ToString & "% " & Msg75 & elapsedTime
 
                     Else
                         If ToolStripProgressBar1.ProgressBar.Style <> ProgressBarStyle.Marquee Then
@@ -652,7 +652,7 @@ Partial Public Class Form1
                         End If
 
                         'write
-                        ToolStripStatusLabel3.Text = Msg78 & strFFOUT
+                        ToolStripStatusLabel3.Text = Msg187 & strFFOUT
 
                     End If
                     StatusStrip1.Refresh()
@@ -664,7 +664,7 @@ Partial Public Class Form1
                 Loop Until prcFFMPEG.HasExited And strFFOUT Is Nothing
 
                 Invoke(New MethodInvoker(Sub()
-                ToolStripStatusLabel3.Text = Msg80
+                ToolStripStatusLabel3.Text = Msg189
 
                 If ToolStripProgressBar1.ProgressBar.Style <> ProgressBarStyle.Blocks Then
                     ToolStripProgressBar1.ProgressBar.Style = ProgressBarStyle.Blocks
