@@ -840,62 +840,62 @@ Partial Public Class Form1
             tmpNumberoffiles = "Number of extracted files : "
         End If
 
-        Dim myText1 As String
-        Dim myText2 As String
-        Dim myText3 As String
-        Dim myText4 As String
-        Dim myText5 As String
-        Dim myText6 As String
-        Dim myText7 As String
-        Dim myText8 As String
+        Dim Msg58 As String
+        Dim Msg59 As String
+        Dim Msg60 As String
+        Dim Msg63 As String
+        Dim Msg144 As String
+        Dim Msg145 As String
+        Dim Msg146 As String
+        Dim Msg147 As String
 
         f = Array.IndexOf(Message, "Msg58")
         If f <> -1 Then
-            myText1 = Msg_String(f)
+            Msg58 = Msg_String(f)
         Else
-            myText1 = "The conversion could not be completed successfully."
+            Msg58 = "The conversion could not be completed successfully."
         End If
         f = Array.IndexOf(Message, "Msg59")
         If f <> -1 Then
-            myText2 = Msg_String(f)
+            Msg59 = Msg_String(f)
         Else
-            myText2 = "Conversion failed"
+            Msg59 = "Conversion failed"
         End If
         f = Array.IndexOf(Message, "Msg60")
         If f <> -1 Then
-            myText3 = Msg_String(f)
+            Msg60 = Msg_String(f)
         Else
-            myText3 = "The conversion process is complete."
+            Msg60 = "The conversion process is complete."
         End If
         f = Array.IndexOf(Message, "Msg63")
         If f <> -1 Then
-            myText4 = Msg_String(f)
+            Msg63 = Msg_String(f)
         Else
-            myText4 = "Conversion complete"
+            Msg63 = "Conversion complete"
         End If
         f = Array.IndexOf(Message, "Msg144")
         If f <> -1 Then
-            myText5 = Msg_String(f)
+            Msg144 = Msg_String(f)
         Else
-            myText5 = "Number of conversions : "
+            Msg144 = "Number of conversions : "
         End If
         f = Array.IndexOf(Message, "Msg145")
         If f <> -1 Then
-            myText6 = Msg_String(f)
+            Msg145 = Msg_String(f)
         Else
-            myText6 = "Number of successful conversions : "
+            Msg145 = "Number of successful conversions : "
         End If
         f = Array.IndexOf(Message, "Msg146")
         If f <> -1 Then
-            myText7 = Msg_String(f)
+            Msg146 = Msg_String(f)
         Else
-            myText7 = "Output Folder : "
+            Msg146 = "Output Folder : "
         End If
         f = Array.IndexOf(Message, "Msg147")
         If f <> -1 Then
-            myText8 = Msg_String(f)
+            Msg147 = Msg_String(f)
         Else
-            myText8 = "Number of conversion failures : "
+            Msg147 = "Number of conversion failures : "
         End If
 
 
@@ -927,9 +927,9 @@ Partial Public Class Form1
             ' Both messages show all three counts. The success text is used when at least one file
             ' converted, even if others failed.
             If Conversion_Complete > 0 Then
-                MessageBox.Show(myText3 & vbCrLf & myText7 & OutputPath & vbCrLf & myText5 & Conversion_Count.ToString & vbCrLf & myText6 & Conversion_Complete.ToString & vbCrLf & myText8 & Conversion_Failed.ToString, myText4, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(Msg60 & vbCrLf & Msg146 & OutputPath & vbCrLf & Msg144 & Conversion_Count.ToString & vbCrLf & Msg145 & Conversion_Complete.ToString & vbCrLf & Msg147 & Conversion_Failed.ToString, Msg63, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
-                MessageBox.Show(myText1 & vbCrLf & myText5 & Conversion_Count.ToString & vbCrLf & myText6 & Conversion_Complete.ToString & vbCrLf & myText8 & Conversion_Failed.ToString, myText2, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(Msg58 & vbCrLf & Msg144 & Conversion_Count.ToString & vbCrLf & Msg145 & Conversion_Complete.ToString & vbCrLf & Msg147 & Conversion_Failed.ToString, Msg59, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
 
             ' Only reached when CheckBox4 is unchecked, so the folder does not open after the
@@ -951,18 +951,18 @@ Partial Public Class Form1
         Dim f As Integer
 
         f = Array.IndexOf(Message, "Msg17")
-        Dim datasearch As String
+        Dim Msg17 As String
         If f <> -1 Then
-            datasearch = Msg_String(f)
+            Msg17 = Msg_String(f)
         Else
-            datasearch = "Error"
+            Msg17 = "Error"
         End If
         f = Array.IndexOf(Message, "Msg21")
-        Dim datasearch2 As String
+        Dim Msg21 As String
         If f <> -1 Then
-            datasearch2 = Msg_String(f)
+            Msg21 = Msg_String(f)
         Else
-            datasearch2 = "An error has occurred."
+            Msg21 = "An error has occurred."
         End If
 
 
@@ -989,7 +989,7 @@ Partial Public Class Form1
                 bw.ReportProgress(_row.Index)
             Next
         Catch ex As Exception
-            MessageBox.Show(datasearch2 & vbCrLf & ex.Message, datasearch, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(Msg21 & vbCrLf & ex.Message, Msg17, MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' The exception is handled here, so the worker completes with no Error for
             ' RunWorkerCompleted.
             Exit Sub
