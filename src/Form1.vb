@@ -237,15 +237,11 @@ Partial Public Class Form1
             If pct.Length = 2 Then
                 pct(1) = pct(1).Replace(")", "")
                 If pct(1).IndexOf("x"c) > -1 Then
-                    Dim rw As String
-                    Dim rh As String
                     Dim prcResolution() As String = pct(1).Split({"x"}, System.StringSplitOptions.None)
-                    rw = prcResolution(0)
-                    rh = prcResolution(1)
-                    Resolution_W = rw
+                    Resolution_W = prcResolution(0)
                     ' The marker follows the closing parenthesis, so only the height can carry it.
                     ' Double.TryParse accepts the trailing spaces left behind.
-                    Resolution_H = rh.Replace(original, "")
+                    Resolution_H = prcResolution(1).Replace(original, "")
 
                 Else
                     Resolution_W = ""
@@ -704,9 +700,7 @@ Partial Public Class Form1
             ' Sets a default quality for each codec name. Names not listed leave the slider where
             ' it was. &H1E is 30 and &H1F is 31. Only the slider is set here; this method does not
             ' copy the value into NumericUpDown1.
-            Dim tmp As String = ComboBox4.Text
-
-            Select Case tmp
+            Select Case ComboBox4.Text
                 Case "AV1 (AOMedia Video 1)"
                     TrackBar3.Value = &H1E
                 Case "Scorenson Spark"
