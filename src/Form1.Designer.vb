@@ -289,7 +289,7 @@ Partial Class Form1
         Me.ComboBox4.Name = "ComboBox4"
         Me.ComboBox4.Location = New Point(130, 10)
         Me.ComboBox4.Width = 300
-        Me.ComboBox4.Items.AddRange(New Object() {"AV1 (AOMedia Video 1)", "Scorenson Spark", "H.264 (MPEG-4 AVC)", "H.265 (MPEG-H HEVC)", "H.266 VVC (Versatile Video Coding)", "Xvid", "Divx", "MPEG-1", "MPEG-2", "MPEG-4", "WMV", "VP8", "VP9", "Theora", "FFV1"})
+        Me.ComboBox4.Items.AddRange(New Object() {"AV1 (AOMedia Video 1)", "Sorenson Spark", "H.264 (MPEG-4 AVC)", "H.265 (MPEG-H HEVC)", "H.266 VVC (Versatile Video Coding)", "Xvid", "Divx", "MPEG-1", "MPEG-2", "MPEG-4", "WMV", "VP8", "VP9", "Theora", "FFV1"})
         Me.ComboBox4.SelectedIndex = 2
         Me.Label2.Name = "Label2"
         Me.Label2.Location = New Point(8, 45)

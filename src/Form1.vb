@@ -703,7 +703,7 @@ Partial Public Class Form1
             Select Case ComboBox4.Text
                 Case "AV1 (AOMedia Video 1)"
                     TrackBar3.Value = &H1E
-                Case "Scorenson Spark"
+                Case "Sorenson Spark"
                     TrackBar3.Value = 5
                 Case "H.264 (MPEG-4 AVC)"
                     TrackBar3.Value = 23

@@ -85,7 +85,7 @@ Module Module1
     ''' </summary>
     Public Max_resolution(,) As String = {
         {"AV1 (AOMedia Video 1)", "35389440"},
-        {"Scorenson Spark", "8847360"},
+        {"Sorenson Spark", "8847360"},
         {"H.264 (MPEG-4 AVC)", "35389440"},
         {"H.265 (MPEG-H HEVC)", "35389440"},
         {"H.266 VVC (Versatile Video Coding)", "132710400"},
