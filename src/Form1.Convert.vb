@@ -1,7 +1,5 @@
 Imports System.ComponentModel
 Imports System.IO
-Imports System.Text
-Imports System.Threading
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form

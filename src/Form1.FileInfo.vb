@@ -1,9 +1,4 @@
-Imports System.Drawing.Drawing2D
-Imports System.Drawing.Text
 Imports System.IO
-Imports System.Net.Security
-Imports System.Windows.Forms.VisualStyles.VisualStyleElement
-Imports Microsoft.VisualBasic.FileIO
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form

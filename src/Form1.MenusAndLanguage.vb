@@ -1,9 +1,5 @@
-Imports System.ComponentModel
 Imports System.Globalization
 Imports System.IO
-Imports System.Runtime.InteropServices
-Imports System.Text
-Imports Microsoft.Win32
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form

@@ -1,16 +1,3 @@
-Imports System.Windows.Forms.VisualStyles.VisualStyleElement
-Imports System.Reflection.Emit
-Imports System.Reflection.Metadata
-Imports System.Security.Policy
-Imports System.Drawing.Imaging
-Imports Microsoft.Win32
-Imports System.Runtime.CompilerServices
-Imports System.Net.Http
-Imports System.Net.NetworkInformation
-Imports System.IO.Compression
-Imports Microsoft.Win32.SafeHandles
-Imports System.Web
-
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 

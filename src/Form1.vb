@@ -1,8 +1,4 @@
-Imports System.ComponentModel
-Imports System.Drawing.Drawing2D
-Imports System.Drawing.Imaging
 Imports System.IO
-Imports System.Runtime.InteropServices
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
